@@ -30,7 +30,7 @@ ErrorHandler:
 	End Sub
 	
 	
-	Private Sub lstFolderName_Change()
+	Private Sub lstFolderName_Change() Handles lstFolderName.TextChanged
 		SetDirty()
 	End Sub
     

@@ -486,7 +486,7 @@ ErrorHandler:
 
 #Region " Private functions "
 
-    Private Sub UserControl_Show()
+    Private Sub UserControl_Show() Handles MyBase.Load
         On Error GoTo ErrorHandler
         Dim pLineNumberN As Integer
         Dim sMyMsg As String

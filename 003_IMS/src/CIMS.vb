@@ -1,13 +1,13 @@
-Imports SperryInterfaceEngine.EventSelectors 'Define the item and folder item event selector
+Imports ElnetoInterfaceEngine.EventSelectors 'Define the item and folder item event selector
 Imports HookLibrary 'Define key hook 
-Imports SperryShared
+Imports ElnetoShared
 Imports IMS.IMSShared
 Imports Outlook = Microsoft.Office.Interop.Outlook
 Imports Word = Microsoft.Office.Interop.Word
 
 <System.Runtime.InteropServices.ProgId("CIMS_NET.CIMS")> _
 Public Class CIMS
-    Implements SperryInterfaceEngine.IModuleAPI
+    Implements ElnetoInterfaceEngine.IModuleAPI
 
     ' global constants --------------------------------------
     Private Const m_addInId As Integer = 65
@@ -24,7 +24,7 @@ Public Class CIMS
     ' ----------------------------------------------------------------
     ' module-level (private) variables
     ' ----------------------------------------------------------------
-    Private m_engine As SperryInterfaceEngine.IEngineAPI    'This interface is set when the add-in starts up
+    Private m_engine As ElnetoInterfaceEngine.IEngineAPI    'This interface is set when the add-in starts up
     Private m_langStrings As Collection
 
     ' ----------------------------------------------------------------
@@ -34,7 +34,7 @@ Public Class CIMS
 
     ' ----------------------------------------------------------------
     'Key to identify this add-in in the engine
-    Private ReadOnly Property Key() As String Implements SperryInterfaceEngine.IModuleAPI.Key
+    Private ReadOnly Property Key() As String Implements ElnetoInterfaceEngine.IModuleAPI.Key
         Get
             ' The Integer id is returned as its text form, "65".
             Key = m_addInId
@@ -43,7 +43,7 @@ Public Class CIMS
 
     ' ----------------------------------------------------------------
     'Section used to store settings.  Keys MUST correspond to those found in CRegistryFolderList
-    Private ReadOnly Property RegistryName() As String Implements SperryInterfaceEngine.IModuleAPI.RegistryName
+    Private ReadOnly Property RegistryName() As String Implements ElnetoInterfaceEngine.IModuleAPI.RegistryName
         Get
             RegistryName = m_section
         End Get
@@ -51,14 +51,14 @@ Public Class CIMS
 
     ' ----------------------------------------------------------------
     'Text to display in the start or stop prompt
-    Private ReadOnly Property FriendlyName() As String Implements SperryInterfaceEngine.IModuleAPI.FriendlyName
+    Private ReadOnly Property FriendlyName() As String Implements ElnetoInterfaceEngine.IModuleAPI.FriendlyName
         Get
             FriendlyName = m_friendlyName
         End Get
     End Property
 
     ' ----------------------------------------------------------------
-    Private ReadOnly Property User() As String Implements SperryInterfaceEngine.IModuleAPI.User
+    Private ReadOnly Property User() As String Implements ElnetoInterfaceEngine.IModuleAPI.User
         Get
             ' Returns "" when no user name is stored.
             User = GetSetting(YSUtil_GetAppTitle, m_section, "UserName", "")
@@ -66,7 +66,7 @@ Public Class CIMS
     End Property
 
     ' ----------------------------------------------------------------
-    Private ReadOnly Property Version() As String Implements SperryInterfaceEngine.IModuleAPI.Version
+    Private ReadOnly Property Version() As String Implements ElnetoInterfaceEngine.IModuleAPI.Version
         Get
             Version = My.Application.Info.Version.ToString
         End Get
@@ -74,7 +74,7 @@ Public Class CIMS
 
     ' ----------------------------------------------------------------
     'First sub executed by the engine when the add-in starts.  Add additional startup function calls to the bottom of this function.
-    Private Function YSStartup(ByRef Engine As Object) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSStartup
+    Private Function YSStartup(ByRef Engine As Object) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSStartup
         On Error GoTo ErrHandler:
 
         YSUtil_LoadLanguageStrings(m_langStrings, m_section)
@@ -95,7 +95,7 @@ ErrHandler:
 
     ' ----------------------------------------------------------------
     'Last sub executed when engine is stopped or Outlook is closed.
-    Private Function YSShutdown() As Integer Implements SperryInterfaceEngine.IModuleAPI.YSShutdown
+    Private Function YSShutdown() As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSShutdown
 
         On Error GoTo ErrHandler:
 
@@ -171,7 +171,7 @@ ErrHandler:
 
     ' ----------------------------------------------------------------
     'This function is called whenever the other Add-Ins need to communicate with this one
-    Private Function YSSendMessage(ByRef theMessage As String) As String Implements SperryInterfaceEngine.IModuleAPI.YSSendMessage
+    Private Function YSSendMessage(ByRef theMessage As String) As String Implements ElnetoInterfaceEngine.IModuleAPI.YSSendMessage
         On Error GoTo ErrHandler:
 
         ' Every message is answered with "noerror", whatever it contains.
@@ -183,7 +183,7 @@ ErrHandler:
 
     ' ----------------------------------------------------------------
     'Executed whenever an explorer window is opened.
-    Private Function YSExplorerOpen(ByVal explorer As Outlook.Explorer) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSExplorerOpen
+    Private Function YSExplorerOpen(ByVal explorer As Outlook.Explorer) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSExplorerOpen
         Dim iAutomatic As Integer
 
         ' This runs on every explorer open, but it writes only while FolderCount is missing. It
@@ -202,17 +202,17 @@ ErrHandler:
 
     ' ----------------------------------------------------------------
     'Executed whenever an explorer window is closed.
-    Private Function YSExplorerClose(ByVal explorer As Outlook.Explorer) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSExplorerClose
+    Private Function YSExplorerClose(ByVal explorer As Outlook.Explorer) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSExplorerClose
     End Function
 
     ' ----------------------------------------------------------------
     'Executed whenever an explorer window is activated.  Activation occurs when an inspector window is closed.
-    Private Function YSExplorerActivate(ByVal explorer As Outlook.Explorer) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSExplorerActivate
+    Private Function YSExplorerActivate(ByVal explorer As Outlook.Explorer) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSExplorerActivate
     End Function
 
     ' ----------------------------------------------------------------
     'Executed whenever an explorer window is deactivated.  Deactivation occurs when an inspector window is opened.
-    Private Function YSExplorerDeactivate(ByVal explorer As Outlook.Explorer) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSExplorerDeactivate
+    Private Function YSExplorerDeactivate(ByVal explorer As Outlook.Explorer) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSExplorerDeactivate
     End Function
 
     ' ----------------------------------------------------------------
@@ -222,7 +222,7 @@ ErrHandler:
 
     ' ----------------------------------------------------------------
     'Executed whenever an inspector window is opened.
-    Private Function YSInspectorOpen(ByVal inspector As Outlook.Inspector) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSInspectorOpen
+    Private Function YSInspectorOpen(ByVal inspector As Outlook.Inspector) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSInspectorOpen
         On Error GoTo ErrHandler:
 
         'If the open item is a mail item, 
@@ -240,23 +240,23 @@ ErrHandler:
 
     ' ----------------------------------------------------------------
     'Executed whenever an inspector window is closed.
-    Private Function YSInspectorClose(ByVal inspector As Outlook.Inspector) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSInspectorClose
+    Private Function YSInspectorClose(ByVal inspector As Outlook.Inspector) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSInspectorClose
     End Function
 
     ' ----------------------------------------------------------------
     'Executed whenever an inspector window is activated.  Activation occurs when an explorer window is closed.
-    Private Function YSInspectorActivate(ByVal inspector As Outlook.Inspector) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSInspectorActivate
+    Private Function YSInspectorActivate(ByVal inspector As Outlook.Inspector) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSInspectorActivate
     End Function
 
     ' ----------------------------------------------------------------
     'Executed whenever an inspector window is deactivated
-    Private Function IModuleAPI_YSInspectorDeactivate(ByVal inspector As Outlook.Inspector) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSInspectorDeactivate
+    Private Function IModuleAPI_YSInspectorDeactivate(ByVal inspector As Outlook.Inspector) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSInspectorDeactivate
     End Function
 
     ' ----------------------------------------------------------------
     'Executed whenever the user clicks an icon or button associated with the Add-In.
     'If the event is part of the addins card, this event will return the associated button Id
-    Private Function ButtonAction(ByRef buttonId As Integer, ByRef CancelDefault As Boolean) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSButtonAction
+    Private Function ButtonAction(ByRef buttonId As Integer, ByRef CancelDefault As Boolean) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSButtonAction
         On Error GoTo ErrHandler:
 
         Dim olExceptionFolder As Outlook.Folder
@@ -632,17 +632,17 @@ ErrHandler:
 
     ' ----------------------------------------------------------------
     'Executed whenever the user clicks a menu option associated with the Add-In.
-    Private Function YSMenuAction(ByRef menuId As Integer, ByRef CancelDefault As Boolean) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSMenuAction
+    Private Function YSMenuAction(ByRef menuId As Integer, ByRef CancelDefault As Boolean) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSMenuAction
     End Function
 
     ' ----------------------------------------------------------------
     'Executed whenever the user clicks a hotkey associated with the Add-In.
-    Private Function YSHotkeyAction(ByRef theHotkey As KeyStroke) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSHotkeyAction
+    Private Function YSHotkeyAction(ByRef theHotkey As KeyStroke) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSHotkeyAction
     End Function
 
     ' ----------------------------------------------------------------
     'Executed whenever the user selects an item, like mail item, that has been sent to this add-in for review.
-    Private Function YSItemEvent(ByRef EventSelector As EventSelectorType, ByRef item As Object, ByRef Cancel As Boolean, ByRef folderEntryId As String, ByRef folderStoreId As String) As Integer Implements SperryInterfaceEngine.IModuleAPI.YSItemEvent
+    Private Function YSItemEvent(ByRef EventSelector As EventSelectorType, ByRef item As Object, ByRef Cancel As Boolean, ByRef folderEntryId As String, ByRef folderStoreId As String) As Integer Implements ElnetoInterfaceEngine.IModuleAPI.YSItemEvent
         On Error GoTo ErrHandler:
 
         Dim iAuto As Integer

@@ -467,7 +467,7 @@ CatchAll:
                         ' leaves "\Inbox".
                         If includeMailboxName = 0 Then
                             If myFolderPath.StartsWith("\\") Then
-                                myAppendix = myFolderPath.IndexOf(Path.DirectorySeparatorChar, 3)
+                                myAppendix = myFolderPath.IndexOf("\"c, 3)
                                 myFolderPath = myFolderPath.Substring(myAppendix)
                             End If
                         End If
@@ -840,7 +840,7 @@ CatchAll:
                     ' through XMLEncode, while the received time is turned into text with the
                     ' current culture's date format.
                     mailDetailInfoNumericDetail =
-                     "<?xml version=" & Chr$(34) & "1.0" & Chr$(34) & " encoding=" & Chr$(34) & "Windows-1252" & Chr$(
+                     "<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "Windows-1252" & Chr(
                          34) & "?>" & vbNewLine &
                      "<!--DocumentProfile-->" & vbNewLine &
                      "<DocumentProfile>" & vbNewLine &
@@ -948,7 +948,7 @@ CatchAll:
 
                     strAscTranDtl = Path.GetFileName(strTIFFileName)
                     mailDetailInfoNumericDetail =
-                      "<?xml version=" & Chr$(34) & "1.0" & Chr$(34) & " encoding=" & Chr$(34) & "Windows-1252" & Chr$(
+                      "<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "Windows-1252" & Chr(
                           34) & "?>" & vbNewLine &
                       "<!--DocumentProfile-->" & vbNewLine &
                       "<DocumentProfile>" & vbNewLine &
@@ -2609,7 +2609,7 @@ CatchAll:
             myPresentation.Saved = Microsoft.Office.Core.MsoTriState.msoTrue
             myPresentation.Close()
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(myPresentation)
+            YSUtil_DestroyComObject(myPresentation)
             myPresentation = Nothing
 
             m_listOfAttachments.Add(myPDFFullPath)
@@ -2657,6 +2657,37 @@ CatchAll:
 
 CatchAll:
         YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveGIFAsPDF")
+    End Function
+
+    ''' <summary>
+    ''' Makes a one-page PDF of the image and adds it to m_listOfAttachments. Returns False when
+    ''' the image can't be read.
+    ''' </summary>
+    Private Function SaveIMGAsPDF(ByVal graphicsIMGFileName As String) As Boolean
+        Dim myPDFDoc As PDFDocument
+        Dim myPDFFullPath As String
+
+        On Error GoTo CatchAll
+
+        SaveIMGAsPDF = False
+
+        myPDFDoc = New PDFDocument("PDFONE-LICENSE-KEY-PLACEHOLDER")
+        myPDFDoc.DrawImage(graphicsIMGFileName)
+
+        myPDFFullPath = My.Computer.FileSystem.GetTempFileName
+        myPDFFullPath = myPDFFullPath.Replace(".tmp", ".pdf")
+        myPDFDoc.Save(myPDFFullPath)
+        myPDFDoc.Close()
+        myPDFDoc.Dispose()
+        myPDFDoc = Nothing
+
+        m_listOfAttachments.Add(myPDFFullPath)
+
+        SaveIMGAsPDF = True
+        Exit Function
+
+CatchAll:
+        GlobalShared.WriteToLog("SaveIMGAsPDF", "Failed to convert " & graphicsIMGFileName & ": " & Err.Description)
     End Function
 
     ''' <summary>
@@ -3028,7 +3059,7 @@ CatchAll:
             YSUtil_GetAppDataFolder(False) & "PrinterRequest.xml"
 
         mySW = New StreamWriter(requestFullPath, False)
-        mySW.WriteLine("<?xml version=" & Chr$(34) & "1.0" & Chr$(34) & " encoding=" & Chr$(34) & "utf-8" & Chr$(34) & "?>")
+        mySW.WriteLine("<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "utf-8" & Chr(34) & "?>")
         mySW.WriteLine("<PrinterRequest>")
         mySW.WriteLine("<Section>" & m_section & "</Section>")
         mySW.WriteLine("<FriendlyName>" & "Imaging Made Simple" & "</FriendlyName>")
@@ -3056,7 +3087,7 @@ CatchAll:
         ' Starts PrintHelperEx.exe from the add-in's folder, hidden (show command 0), with the
         ' request file as its only argument, and does not wait for it to exit. The result comes
         ' back only through the SavedTIFFilename setting polled below.
-        ShellExecute(0, "Open", Chr$(34) & My.Application.Info.DirectoryPath & "\" & "PrintHelperEx.exe " & Chr$(34), Chr$(34) & requestFullPath & Chr$(34), "", 0)
+        ShellExecute(0, "Open", Chr(34) & My.Application.Info.DirectoryPath & "\" & "PrintHelperEx.exe " & Chr(34), Chr(34) & requestFullPath & Chr(34), "", 0)
         GlobalShared.WriteToLog("PrintItem", "Successfully submitted PDF conversion job")
 
         errorLine = 10

@@ -1,0 +1,4 @@
+namespace Atalasoft.Imaging {
+    public class AtalaImage {
+    }
+}

@@ -1,0 +1,5 @@
+namespace Atalasoft.Imaging.Codec.Pdf {
+    public enum AnnotationRenderSettings {
+        RenderAll
+    }
+}
