@@ -19,9 +19,8 @@ Module Program
         End If
         m_mailbox = Path.GetFullPath(args(0))
         Environment.SetEnvironmentVariable("OUTLOOK_MAILBOX", m_mailbox)
-        ' CreateObject finds a ProgId only in loaded assemblies.
-        AppDomain.CurrentDomain.Load(GetType(IMS.CIMS).Assembly.GetName())
-        AppDomain.CurrentDomain.Load(GetType(IMSProp.UC1).Assembly.GetName())
+        ' CreateObject finds a ProgId only in loaded assemblies: both are loaded here.
+        Dim loaded = {GetType(IMS.CIMS).Assembly, GetType(IMSProp.UC1).Assembly}
 
         m_engine = New Engine
         m_module = CreateObject("CIMS_NET.CIMS")
@@ -34,19 +33,20 @@ Module Program
         Console.WriteLine("Version: " & m_module.Version)
         Console.WriteLine("mailbox: " & m_mailbox)
 
-        Dim line = Console.ReadLine()
-        While line IsNot Nothing
+        Do
+            If Not Console.IsInputRedirected Then Console.Write("> ")
+            Dim line = Console.ReadLine()
+            If line Is Nothing Then Exit Do
             line = line.Trim()
             If Console.IsInputRedirected And line <> "" Then Console.WriteLine("> " & line)
-            If line = "quit" Then Exit While
+            If line = "quit" Then Exit Do
             Try
                 Run(line)
             Catch ex As Exception
                 Console.WriteLine("error: " & ex.Message)
             End Try
             Application.DoEvents()
-            line = Console.ReadLine()
-        End While
+        Loop
         m_module.YSShutdown()
     End Sub
 
