@@ -119,7 +119,7 @@ Public Module TestSupport
     End Function
 
     Public Function PptxBytes(ParamArray slides() As String) As Byte()
-        Dim entries As New List(Of Object)
+        Dim entries As New List(Of Object) From {"ppt/presentation.xml", Bytes("<p:presentation xmlns:p=""http://schemas.openxmlformats.org/presentationml/2006/main""><p:sldSz cx=""9144000"" cy=""6858000""/></p:presentation>")}
         For i = 0 To slides.Length - 1
             entries.Add("ppt/slides/slide" & (i + 1) & ".xml")
             entries.Add(Bytes("<p:sld xmlns:p=""http://schemas.openxmlformats.org/presentationml/2006/main"" xmlns:a=""http://schemas.openxmlformats.org/drawingml/2006/main""><p:cSld><p:spTree><p:sp><p:txBody><a:p><a:r><a:t>" & slides(i) & "</a:t></a:r></a:p></p:txBody></p:sp></p:spTree></p:cSld></p:sld>"))

@@ -561,15 +561,15 @@ CatchAll:
 
             nOverwriteWanted = CInt(GetSetting(YSUtil_GetAppTitle(), m_section, "OverwriteWanted", "1"))
             ' OverwriteWanted (default 1) deletes an existing PDF of the same name. With 0 the
-            ' existing file is kept and "-1", "-2" and so on are tried until a name is free, for
-            ' example "Subject.pdf" then "Subject-1.pdf".
+            ' existing file (the PDF, or the TIFF that stays of it) is kept and "-1", "-2" and so on
+            ' are tried until a name is free, for example "Subject.pdf" then "Subject-1.pdf".
             If nOverwriteWanted <> 0 Then
                 If My.Computer.FileSystem.FileExists(myPDFFullPath) Then
                     My.Computer.FileSystem.DeleteFile(myPDFFullPath)
                 End If
             Else
                 myAppendix = 0
-                Do While My.Computer.FileSystem.FileExists(myPDFFullPath)
+                Do While My.Computer.FileSystem.FileExists(myPDFFullPath) Or My.Computer.FileSystem.FileExists(myPDFFullPath.Replace(".pdf", ".tif"))
                     myAppendix += 1
                     myPDFFullPath = Path.Combine(strSavePath, myFileName & "-" & CStr(myAppendix) & ".pdf")
                 Loop
@@ -1057,8 +1057,9 @@ CatchAll:
                 GlobalShared.MyDeleteFile(strFileToDelete)
             Next
             errorLine = 424
+            ' The copies named after the original attachments sit beside the temp files.
             For item = 1 To m_listOfOriginalFailedAttachments.Count
-                strFileToDelete = CStr(m_listOfOriginalFailedAttachments(item - 1))
+                strFileToDelete = Path.Combine(Path.GetDirectoryName(CStr(m_listOfFailedAttachments(item - 1))), YSUtil_MakeValidFileName(CStr(m_listOfOriginalFailedAttachments(item - 1))))
                 GlobalShared.MyDeleteFile(strFileToDelete)
             Next
         End If
@@ -2134,6 +2135,7 @@ CatchAll:
 
                 ElseIf strDocumentType = ".msg" Then
                     Dim saveAttachment As Boolean
+                    Dim msgNameIndex As Integer
 
                     errorLine = 130
                     strTempOutlookMSGName = My.Computer.FileSystem.GetTempFileName
@@ -2144,8 +2146,8 @@ CatchAll:
                         saveAttachment = False
                     Else
                         ' SaveMSGAsPDF adds the message's own PDF and then converts the nested
-                        ' attachments. The nested names therefore reach
-                        ' m_listOfOriginalAttachments before this message's name is added below.
+                        ' attachments, so this message's name goes in at the place of its PDF.
+                        msgNameIndex = m_listOfOriginalAttachments.Count
                         saveAttachment = SaveMSGAsPDF(strTempOutlookMSGName)
                     End If
 
@@ -2153,7 +2155,7 @@ CatchAll:
                         m_listOfFailedAttachments.Add(strTempOutlookMSGName)
                         m_listOfOriginalFailedAttachments.Add(rdoAttachment.FileName)
                     Else
-                        m_listOfOriginalAttachments.Add(rdoAttachment.FileName)
+                        m_listOfOriginalAttachments.Insert(msgNameIndex, rdoAttachment.FileName)
                         rdoAttachment = Nothing
 
                         GlobalShared.MyDeleteFile(strTempOutlookMSGName)
