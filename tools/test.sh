@@ -12,7 +12,7 @@ passed=0; failed=0
 for dll in tests/Atalasoft.Tests/bin/Debug/Atalasoft.Tests.dll tests/IMS.Tests/bin/Debug/IMS.Tests.dll; do
   [ -f "$dll" ] || continue
   out="$scratch/$(basename "$dll").log"
-  HOME="$scratch/home" MONO_IOMAP=all TMPDIR="$scratch" xvfb-run -a mono "$runner" "$dll" -noappdomain -parallel none 2>&1 | tee "$out" || true
+  HOME="$scratch/home" MONO_IOMAP=all TMPDIR="$scratch" timeout 1200 xvfb-run -a mono "$runner" "$dll" -noappdomain -parallel none 2>&1 | tee "$out" || true
   line=$(grep -E "Total: [0-9]+" "$out" | tail -1)
   if [ -z "$line" ]; then echo "no summary from $dll"; failed=$((failed + 1)); continue; fi
   total=$(sed -E 's/.*Total: ([0-9]+).*/\1/' <<<"$line")

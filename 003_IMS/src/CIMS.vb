@@ -68,7 +68,8 @@ Public Class CIMS
     ' ----------------------------------------------------------------
     Private ReadOnly Property Version() As String Implements ElnetoInterfaceEngine.IModuleAPI.Version
         Get
-            Version = My.Application.Info.Version.ToString
+            ' The module's own version, whichever program hosts it.
+            Version = GetType(CIMS).Assembly.GetName().Version.ToString
         End Get
     End Property
 
@@ -489,6 +490,8 @@ ErrHandler:
                             WriteToLog("ButtonAction", "User selected to cancel while choosing where to save")
                             ' Cancelling one prompt ends the whole run. Selected items not yet
                             ' reached are not processed, and the function returns 0.
+                            m_frmProgress.Close()
+                            m_frmProgress = Nothing
                             ButtonAction = 0 'Function return value must be set
                             Exit Function
                         End If

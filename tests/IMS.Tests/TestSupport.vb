@@ -162,6 +162,7 @@ Public Class DialogAnswerer
     Private ReadOnly m_timer As New Timer With {.Interval = 100}
     Private ReadOnly m_answer As Func(Of Form, Boolean)
     Public ReadOnly Seen As New List(Of String)
+    Private ReadOnly m_visits As New Dictionary(Of Form, Integer)
 
     Public Sub New(Optional answer As Func(Of Form, Boolean) = Nothing)
         m_answer = answer
@@ -172,6 +173,11 @@ Public Class DialogAnswerer
     Private Sub OnTick(sender As Object, e As EventArgs)
         For Each form In Application.OpenForms.Cast(Of Form)().ToList()
             If form.Modal AndAlso form.Visible Then
+                m_visits(form) = If(m_visits.ContainsKey(form), m_visits(form), 0) + 1
+                If m_visits(form) > 300 Then
+                    form.Close()
+                    Continue For
+                End If
                 Dim field = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
                 Seen.Add(form.Text & If(field Is Nothing, "", ": " & CStr(field.GetValue(form))))
                 If m_answer Is Nothing OrElse Not m_answer(form) Then
