@@ -7,46 +7,13 @@ Imports Outlook = Microsoft.Office.Interop.Outlook
 Public Class OptionsPageTests
     Implements IDisposable
 
-    Private Class TestEngine
-        Implements IEngineAPI
-        Public ReadOnly App As New Outlook.Application, Messages As New List(Of String)
-        Public ReadOnly Property olApp As Object Implements IEngineAPI.olApp
-            Get
-                Return App
-            End Get
-        End Property
-        Public Sub YSAddButtonExplorer(m As IModuleAPI, i As Integer, j As Integer, c As String, b As Boolean, o As Object, s As String, t As String) Implements IEngineAPI.YSAddButtonExplorer
-        End Sub
-        Public Sub YSAddButtonInspector(m As IModuleAPI, i As Integer, j As Integer, c As String, b As Boolean, o As Object, s As String, t As String) Implements IEngineAPI.YSAddButtonInspector
-        End Sub
-        Public Sub YSSubscribeToMultipleItemEvents(m As IModuleAPI, e As EventSelectors.EventSelectorType, a As String, s As String) Implements IEngineAPI.YSSubscribeToMultipleItemEvents
-        End Sub
-        Public Function YSSendMessageToModule(moduleName As String, message As String) As String Implements IEngineAPI.YSSendMessageToModule
-            Messages.Add(moduleName & ": " & message)
-            Return "noerror"
-        End Function
-        Public Function YSGetFolder(entryId As String, storeId As String) As Object Implements IEngineAPI.YSGetFolder
-            Return App.GetNamespace("MAPI").GetFolderFromID(entryId, storeId)
-        End Function
-        Public Sub WriteToLog(m As IModuleAPI, functionName As String, message As String) Implements IEngineAPI.WriteToLog
-            Messages.Add("log: " & message)
-        End Sub
-    End Class
-
-    Private Class TestHost
-        Public ReadOnly Engine As New TestEngine, OutlookApplication As Object = Engine.App
-        Public StatusChanges As Integer
-        Public Sub OnStatusChange()
-            StatusChanges += 1
-        End Sub
-    End Class
-
-    Private m_host As TestHost, m_form As Form, m_page As IMSProp.UC1, m_error As Exception, m_browseTo As String
+    Private m_host As EngineHost.Host, m_printed As New StringWriter, m_out As TextWriter = Console.Out, m_form As Form, m_page As IMSProp.UC1, m_error As Exception, m_browseTo As String
     Private ReadOnly m_answered As New HashSet(Of Form)
 
     ''' <summary>Opens the page as the engine does: SetHost, then shown in a form (Load reads the settings).</summary>
     Private Sub Open()
-        m_host = New TestHost
+        m_host = New EngineHost.Host(New EngineHost.Engine())
+        Console.SetOut(m_printed)
         m_page = New IMSProp.UC1()
         m_page.SetHost(m_host)
         m_form = New Form With {.Width = 720, .Height = 640}
@@ -57,7 +24,13 @@ Public Class OptionsPageTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If m_form IsNot Nothing Then m_form.Close()
+        Console.SetOut(m_out)
     End Sub
+
+    ' The messages the engine printed for other modules.
+    Private Function Printed() As List(Of String)
+        Return m_printed.ToString().Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Where(Function(l) l.StartsWith("to ")).ToList()
+    End Function
 
     Private Function Ctl(Of T As Control)(name As String, Optional root As Control = Nothing) As T
         Return DirectCast(If(root, m_page).Controls.Find(name, True).Single(), T)
@@ -201,7 +174,7 @@ Public Class OptionsPageTests
             Ctl(Of RadioButton)("optPaperSizeLetter").Checked = True
             Ctl(Of RadioButton)("optManualCommand").Checked = True
             Assert.True(m_page.Dirty)
-            Assert.True(m_host.StatusChanges > 0)
+            Assert.Contains("options changed", m_printed.ToString())
             m_page.Apply()
             Assert.False(m_page.Dirty)
         End Using
@@ -403,8 +376,8 @@ Public Class OptionsPageTests
             Assert.Null(m_error)
             ' saved: Invoice 1 and its attachment, Invoice 3; Invoice 2's attachment fails; the newsletter is filtered out
             Assert.Equal(5, SavedFiles().Length)
-            Assert.Equal(2, m_host.Engine.Messages.Count)
-            Assert.All(m_host.Engine.Messages, Sub(m) Assert.True(m.StartsWith("AutoPrint: Print:") AndAlso File.Exists(m.Substring(17))))
+            Assert.Equal(2, Printed().Count)
+            Assert.All(Printed(), Sub(m) Assert.True(m.StartsWith("to AutoPrint: Print:") AndAlso File.Exists(m.Substring(20))))
             Assert.Equal("IMS Failed", New Outlook.Application().GetNamespace("MAPI").GetItemFromID("Failed/b.eml").Categories)
             Assert.Equal({"a.eml", "c.eml"}, Directory.GetFiles(Path.Combine(mailbox, "Inbox"), "*.eml").Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
             Assert.Equal("2|Archive|Inbox|Inbox|" & mailbox, Prefs("ProcessNowFolderCount", "ProcessNowFolderName1", "ProcessNowFolderName2", "ProcessNowFolderEntryId2", "ProcessNowFolderStoreId2"))
@@ -420,7 +393,7 @@ Public Class OptionsPageTests
         End Using
         Assert.Null(m_error)
         Assert.Equal(";3/3;Archive,Inbox;1/2;OK;", seen)
-        Assert.Equal(3, m_host.Engine.Messages.Count)
-        Assert.Contains("Invoice 4", m_host.Engine.Messages(2))
+        Assert.Equal(3, Printed().Count)
+        Assert.Contains("Invoice 4", Printed()(2))
     End Sub
 End Class
