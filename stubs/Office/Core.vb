@@ -1,5 +1,5 @@
 ' Stand-in for the Office core library (office.dll): the MsoTriState and MsoLineStyle enums, and the
-' 1-based collection that the Word, Excel, PowerPoint and Publisher stand-ins share.
+' 1-based collection that the Office, Outlook and Redemption stand-ins share.
 Namespace Microsoft.Office.Core
     Public Enum MsoTriState
         msoTrue = -1

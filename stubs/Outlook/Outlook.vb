@@ -33,28 +33,6 @@ Namespace Microsoft.Office.Interop.Outlook
         olMHTML = 10
     End Enum
 
-    ' Outlook's collections: 1-based Item(i), Count, For Each.
-    Public MustInherit Class OneBasedList(Of T)
-        Implements IEnumerable
-        Friend ReadOnly List As New List(Of T)
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(index As Integer) As T
-            Get
-                Return List(index - 1)
-            End Get
-        End Property
-
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
-    End Class
-
     Public Class Application
         Private m_session As [NameSpace], m_explorer As Explorer
         Friend m_inspector As Inspector
@@ -105,7 +83,7 @@ Namespace Microsoft.Office.Interop.Outlook
         Public ReadOnly Property Folders As Folders
             Get
                 Dim f As New Folders
-                f.List.Add(New Folder(Me, ""))
+                f.m_items.Add(New Folder(Me, ""))
                 Return f
             End Get
         End Property
@@ -117,7 +95,7 @@ Namespace Microsoft.Office.Interop.Outlook
                 Dim names = If(System.IO.File.Exists(file), System.IO.File.ReadAllLines(file).Where(Function(n) n.Trim() <> "").ToArray(),
                     {"Red Category", "Orange Category", "Yellow Category", "Green Category", "Blue Category", "Purple Category"})
                 For Each n In names
-                    c.List.Add(New Category With {.Name = n.Trim()})
+                    c.m_items.Add(New Category With {.Name = n.Trim()})
                 Next
                 Return c
             End Get
@@ -171,7 +149,7 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class Categories
-        Inherits OneBasedList(Of Category)
+        Inherits Microsoft.Office.Core.OfficeCollection(Of Category)
     End Class
 
     Public Class Category
@@ -179,7 +157,7 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class Folders
-        Inherits OneBasedList(Of Folder)
+        Inherits Microsoft.Office.Core.OfficeCollection(Of Folder)
     End Class
 
     ' A folder of the mailbox: a directory under its root.
@@ -245,7 +223,7 @@ Namespace Microsoft.Office.Interop.Outlook
             Get
                 Dim f As New Folders
                 For Each d In Directory.GetDirectories(Dir).OrderBy(Function(x) x, StringComparer.OrdinalIgnoreCase)
-                    f.List.Add(New Folder(Session, If(RelPath = "", "", RelPath & "/") & Path.GetFileName(d)))
+                    f.m_items.Add(New Folder(Session, If(RelPath = "", "", RelPath & "/") & Path.GetFileName(d)))
                 Next
                 Return f
             End Get
@@ -256,7 +234,7 @@ Namespace Microsoft.Office.Interop.Outlook
             Get
                 Dim i As New Items
                 For Each file In Directory.GetFiles(Dir).Where(AddressOf IsMailFile).OrderBy(Function(x) Path.GetFileName(x), StringComparer.OrdinalIgnoreCase)
-                    i.List.Add(New MailItem(Session, file))
+                    i.m_items.Add(New MailItem(Session, file))
                 Next
                 Return i
             End Get
@@ -272,7 +250,7 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class Items
-        Inherits OneBasedList(Of MailItem)
+        Inherits Microsoft.Office.Core.OfficeCollection(Of MailItem)
     End Class
 
     ' A mail file of the mailbox. UnRead and Categories live in the sidecar "<file>.props" (Save writes it).
@@ -388,7 +366,7 @@ Namespace Microsoft.Office.Interop.Outlook
             Get
                 Dim a As New Attachments
                 For Each p In Mail.Parts
-                    a.List.Add(New Attachment With {.FileName = p.FileName})
+                    a.m_items.Add(New Attachment With {.FileName = p.FileName})
                 Next
                 Return a
             End Get
@@ -446,7 +424,7 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     Public Class Attachments
-        Inherits OneBasedList(Of Attachment)
+        Inherits Microsoft.Office.Core.OfficeCollection(Of Attachment)
     End Class
 
     Public Class Attachment
@@ -478,16 +456,16 @@ Namespace Microsoft.Office.Interop.Outlook
         End Property
 
         Public Sub AddToSelection(Item As Object)
-            m_selection.List.Add(Item)
+            m_selection.m_items.Add(Item)
         End Sub
 
         Public Sub ClearSelection()
-            m_selection.List.Clear()
+            m_selection.m_items.Clear()
         End Sub
     End Class
 
     Public Class Selection
-        Inherits OneBasedList(Of Object)
+        Inherits Microsoft.Office.Core.OfficeCollection(Of Object)
     End Class
 
     Public Class Inspector

@@ -104,7 +104,7 @@ Namespace Redemption
             Get
                 Dim a As New RDOAttachments
                 For Each p In Mail.Parts
-                    a.List.Add(New RDOAttachment(p, Mail.IsHidden(p)))
+                    a.m_items.Add(New RDOAttachment(p, Mail.IsHidden(p)))
                 Next
                 Return a
             End Get
@@ -158,7 +158,7 @@ Namespace Redemption
     End Class
 
     Public Class RDOAttachments
-        Inherits OneBasedList(Of RDOAttachment)
+        Inherits Microsoft.Office.Core.OfficeCollection(Of RDOAttachment)
     End Class
 
     Public Class RDOAttachment
