@@ -521,8 +521,9 @@ ErrorHandler:
         m_initializing = False
         Exit Sub
 ErrorHandler:
+        m_initializing = False
         sMyMsg = "Error occurred at line " & CStr(pLineNumberN) & ".  Reason: " & Err.Description
-        CYSUtil.YSUtil_MsgBox(sMyMsg, MsgBoxResult.Ok, "IMS.Show")
+        CYSUtil.YSUtil_MsgBox(sMyMsg, MsgBoxStyle.OkOnly, "IMS.Show")
     End Sub
     ''' <summary>
     ''' Drops the references to the folder list, help texts and host so the COM objects they hold
@@ -580,7 +581,7 @@ ErrorHandler:
             Exit Property
 ErrorHandler:
             Dim sMyMsg As String = "Error occurred at line " & CStr(pLineNumberN) & ".  Reason: " & Err.Description
-            CYSUtil.YSUtil_MsgBox(sMyMsg, MsgBoxResult.Ok, "IMS.Enabled")
+            CYSUtil.YSUtil_MsgBox(sMyMsg, MsgBoxStyle.OkOnly, "IMS.Enabled")
         End Set
     End Property
 #End Region

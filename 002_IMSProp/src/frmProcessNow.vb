@@ -367,13 +367,14 @@ ErrorHandler:
                                             changeMade = False
                                             ' Categories is a "; "-separated list. The new
                                             ' category is appended only when it is not already
-                                            ' there, and Save is called only when something
-                                            ' changed, so already-tagged emails are not rewritten.
+                                            ' one of its names, and Save is called only when
+                                            ' something changed, so already-tagged emails are not
+                                            ' rewritten.
                                             If categoryList = "" Then
                                                 olMail.Categories() = exceptionCategory
                                                 changeMade = True
                                             Else
-                                                If Not categoryList.Contains(exceptionCategory) Then
+                                                If Array.IndexOf(Split(categoryList.Replace("; ", ";"), ";"), exceptionCategory) < 0 Then
                                                     olMail.Categories() = categoryList & "; " & exceptionCategory
                                                     changeMade = True
                                                 End If
@@ -454,14 +455,13 @@ ErrorHandler:
 
         Call MsgBox(CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(189)), MsgBoxStyle.OkOnly, _
             "Imaging Made Simple" & CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(190)))
-        ' m_engine is cleared at the end of every completed run.
+        ' m_engine is kept for the next run in this form; it is released when the form closes.
         cmdProcessNow.Enabled = True
         cmdCancel.Enabled = False
         m_saveManager = Nothing
         olNS = Nothing
         itm = Nothing
         items = Nothing
-        m_engine = Nothing
         Exit Sub
 
 ' Buttons are re-enabled here so the form can be run again after an error.
@@ -494,7 +494,7 @@ ErrorHandler:
         Return exceptionFolder
 
 ErrorHandler:
-        Call CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.GetExceptionFolder")
+        Call CYSUtil.YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.GetExceptionFolder")
         Return exceptionFolder
     End Function
 
@@ -552,7 +552,7 @@ ErrorHandler:
         If m_olApp Is Nothing Then
             If m_engine Is Nothing Then
                 Call CYSUtil.YSUtil_MsgBox("Error occurred.  No valid Outlook object was found.", _
-                    MsgBoxResult.Ok, "ProcessNow.Load")
+                    MsgBoxStyle.OkOnly, "ProcessNow.Load")
             Else
                 m_olApp = Engine.olApp
             End If

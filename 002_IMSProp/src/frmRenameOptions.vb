@@ -43,7 +43,7 @@ Friend Class frmRenameOptions
 
         strFormat = cboDateFormat.Text & " " & cboTimeFormat.Text
         ' Any error from the format, parse or reformat steps below lands in Err instead of being
-        ' raised. Only an error-free run shows a message, so an invalid format gives no feedback.
+        ' raised, and the message then says that the format is not valid.
         On Error Resume Next
         Err.Clear()
 
@@ -56,7 +56,8 @@ Friend Class frmRenameOptions
         strDateTime = Format(dateReturn, strFormat)
 
         If Err.Number <> 0 Then
-
+            answer = MsgBox("This is not a valid format.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, _
+                "Invalid Format")
         Else
             answer = MsgBox("This is a valid format.  Current date and time in that format: " & strDateTime, MsgBoxStyle.OkOnly, _
                 "Valid Format")

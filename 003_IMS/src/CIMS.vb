@@ -116,7 +116,7 @@ ErrHandler:
         m_engine = Nothing
         Exit Function
 ErrHandler:
-        YSUtil_MsgBox("Error ocurred during shutdown.  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.YSShutdown")
+        YSUtil_MsgBox("Error ocurred during shutdown.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.YSShutdown")
     End Function
 
     ' ----------------------------------------------------------------
@@ -179,7 +179,7 @@ ErrHandler:
         YSSendMessage = "noerror"
         Exit Function
 ErrHandler:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.SendMessage")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.SendMessage")
     End Function
 
     ' ----------------------------------------------------------------
@@ -341,11 +341,11 @@ ErrHandler:
                     End If
 
                     step_Renamed = 10
-                    ' Only an empty stored value skips the category. The default "(none)" is not
-                    ' empty, so it is assigned as it stands.
+                    ' An empty stored value, or the default "(none)" that the options page offers,
+                    ' skips the category.
                     sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintFailureCategory", "(none)")
                     WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
-                    If sMarkEmailCategoryValue <> "" Then
+                    If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" Then
                         objOL.Categories = sMarkEmailCategoryValue
                     End If
 
@@ -510,7 +510,7 @@ ErrHandler:
                         step_Renamed = 206
                         sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintFailureCategory", "(none)")
                         WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
-                        If sMarkEmailCategoryValue <> "" Then
+                        If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" Then
                             objOL.Categories = sMarkEmailCategoryValue
                         End If
 
@@ -592,7 +592,8 @@ ErrHandler:
 
                                 sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintSuccessCategory", "(none)")
                                 WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
-                                If sMarkEmailCategoryValue <> "" Then
+                                ' A deleted email (PostProcess 2) is gone and takes no category.
+                                If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" And iPostProcess <> 2 Then
                                     objOL.Categories = sMarkEmailCategoryValue
                                 End If
 
@@ -623,7 +624,7 @@ ErrHandler:
 
 ErrHandler:
         ' step_Renamed is the last checkpoint reached, not a source line number.
-        YSUtil_MsgBox("Error occurred at line " & step_Renamed & ".  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.ButtonAction")
+        YSUtil_MsgBox("Error occurred at line " & step_Renamed & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.ButtonAction")
         If m_frmProgress IsNot Nothing Then
             m_frmProgress.Close()
         End If
@@ -690,7 +691,7 @@ ErrHandler:
                     If filename = "" Then
                         sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintFailureCategory", "(none)")
                         WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
-                        If sMarkEmailCategoryValue <> "" Then
+                        If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" Then
                             item.Categories = sMarkEmailCategoryValue
                         End If
 
@@ -738,7 +739,8 @@ ErrHandler:
                             End If
                             sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintSuccessCategory", "(none)")
                             WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
-                            If sMarkEmailCategoryValue <> "" Then
+                            ' A deleted email (PostProcess 2) is gone and takes no category.
+                            If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" And iPostProcess <> 2 Then
                                 item.Categories = sMarkEmailCategoryValue
                             End If
                         End If
@@ -753,7 +755,7 @@ ErrHandler:
         End If
         Exit Function
 ErrHandler:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.YSItemEvent")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.YSItemEvent")
     End Function
 
     ' ----------------------------------------------------------------
@@ -809,7 +811,7 @@ ErrHandler:
 
         Exit Sub
 ErrHandler:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.saveManager.Progress")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.saveManager.Progress")
     End Sub
 
     ' ----------------------------------------------------------------
@@ -874,6 +876,10 @@ ErrHandler:
         Exit Function
 ErrHandler:
         YSUtil_MsgBox("Error occurred at line " & step_Renamed & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.CreateTestPDF")
+        ' The document is closed and, as above, the Word started here is quit when it holds no
+        ' other document, so no hidden Word is left running.
+        If Not (objWord Is Nothing) Then objWord.Close(False)
+        If Not (objWordApp Is Nothing) AndAlso objWordApp.Documents.Count = 0 Then objWordApp.Quit(False)
     End Function
 
     ' ----------------------------------------------------------------

@@ -24,7 +24,7 @@ Friend Class frmProgress
         Exit Sub
 
 ErrorHandler:
-        YSUtil_MsgBox("Error occurred loading form.  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.frmProgress.Load")
+        YSUtil_MsgBox("Error occurred loading form.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.frmProgress.Load")
 
     End Sub
 

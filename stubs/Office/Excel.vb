@@ -156,8 +156,10 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        ' An address that is not a cell or a range of cells (e.g. "A1:[1") raises an error, as in Excel.
         Public ReadOnly Property Range(Cell1 As String) As Excel.Range
             Get
+                If Not Regex.IsMatch(Cell1, "^\$?[A-Za-z]+\$?\d+(:\$?[A-Za-z]+\$?\d+)?$") Then Throw New COMException("Exception from HRESULT: 0x800A03EC")
                 Dim a = Area(Cell1)
                 Return New Excel.Range(Me, a(0), a(1), a(2), a(3))
             End Get

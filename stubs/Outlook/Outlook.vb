@@ -254,9 +254,10 @@ Namespace Microsoft.Office.Interop.Outlook
     End Class
 
     ' A mail file of the mailbox. UnRead and Categories live in the sidecar "<file>.props" (Save writes it).
+    ' After Delete the item is gone: setting Categories or saving it raises an error, as in Outlook.
     Public Class MailItem
         Private ReadOnly m_session As [NameSpace]
-        Private m_file As String, m_mail As MailFile, m_props As Dictionary(Of String, String)
+        Private m_file As String, m_mail As MailFile, m_props As Dictionary(Of String, String), m_deleted As Boolean
 
         Friend Sub New(session As [NameSpace], file As String)
             m_session = session
@@ -352,6 +353,7 @@ Namespace Microsoft.Office.Interop.Outlook
                 Return If(m_props.ContainsKey("Categories"), m_props("Categories"), "")
             End Get
             Set(value As String)
+                Gone()
                 m_props("Categories") = value
             End Set
         End Property
@@ -391,7 +393,12 @@ Namespace Microsoft.Office.Interop.Outlook
         End Property
 
         Public Sub Save()
+            Gone()
             WriteProps(m_file, m_props)
+        End Sub
+
+        Private Sub Gone()
+            If m_deleted Then Throw New System.Runtime.InteropServices.COMException("The item was deleted: " & EntryID)
         End Sub
 
         Public Function Move(DestFldr As MAPIFolder) As Object
@@ -407,6 +414,7 @@ Namespace Microsoft.Office.Interop.Outlook
             Else
                 Move(m_session.GetDefaultFolder(OlDefaultFolders.olFolderDeletedItems))
             End If
+            m_deleted = True
         End Sub
 
         ' Opens an inspector on the item, which becomes the application's active inspector.

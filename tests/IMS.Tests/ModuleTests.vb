@@ -112,14 +112,16 @@ Public Class ModuleTests
         Dim name = "Good - " & Stamp()
         Assert.Equal({name & ".tif", name & ".xml"}, SavedFiles())
         Assert.False(Reread(good).UnRead)
-        Assert.Equal({"(none)", "Failed"}, {good.Categories, bad.Categories})
+        Assert.Equal({"", "Failed"}, {good.Categories, bad.Categories})
         Assert.Equal({"bad.eml"}, Directory.GetFiles(Path.Combine(m_mailbox, "Errors")).Select(AddressOf Path.GetFileName))
         Assert.Equal("Good", Reread(good).Subject)
-        ' PostProcess 2 deletes the mail: it moves to Deleted Items.
-        SetPref("PostProcess", 2)
-        Select2(good)
-        Run(Function() m_module.YSButtonAction(ExplorerButton, False))
-        Assert.Equal({"good.eml"}, Directory.GetFiles(Path.Combine(m_mailbox, "Deleted Items"), "*.eml").Select(AddressOf Path.GetFileName))
+        ' PostProcess 2 deletes each mail: it moves to Deleted Items, with no category.
+        SetPref("PostProcess", 2) : SetPref("PrintSuccessCategory", "Done")
+        Dim other = Add("Inbox", "other.eml", Eml("Other", "Body"))
+        Select2(good, other)
+        Assert.Equal(1, Run(Function() m_module.YSButtonAction(ExplorerButton, False)))
+        Assert.Empty(m_seen)
+        Assert.Equal({"good.eml", "other.eml"}, Directory.GetFiles(Path.Combine(m_mailbox, "Deleted Items"), "*.eml").Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
         Assert.Empty(Directory.GetFiles(Path.Combine(m_mailbox, "Inbox"), "*.eml"))
     End Sub
 
@@ -143,7 +145,7 @@ Public Class ModuleTests
             bad.Display()
             Assert.Equal(1, Run(Function() m_module.YSButtonAction(InspectorButton, False)))
             Assert.True((suppress = 0) = m_seen.Contains("Imaging Made Simple: The email could not be saved. It remains in its folder."), String.Join("|", m_seen))
-            Assert.Equal("(none)", bad.Categories)
+            Assert.Equal("", bad.Categories)
             Assert.True(Reread(bad).UnRead)
         Next
         Assert.Equal(2, SavedFiles().Length)
@@ -161,14 +163,15 @@ Public Class ModuleTests
         Assert.Equal({name & ".tif", name & ".xml"}, SavedFiles())
         Assert.Empty(m_seen)
         Assert.False(Reread(invoice).UnRead)
-        Assert.Equal("(none)", invoice.Categories)
+        Assert.Equal("", invoice.Categories)
         Assert.Contains("to AutoPrint: Print:" & Path.Combine(SaveFolder(), name & ".tif"), m_printed.ToString())
         Dim logStart = LogText().Length
         Deliver("b.eml", Eml("Hello", "Body"))
         Assert.Equal(2, SavedFiles().Length)
         Assert.Contains("Failed filter check for email: Hello", LogText().Substring(logStart))
-        SetPref("SaveAll", 1) : SetPref("PostProcess", 2)
+        SetPref("SaveAll", 1) : SetPref("PostProcess", 2) : SetPref("PrintSuccessCategory", "Done")
         Deliver("c.eml", Eml("Hello again", "Body"))
+        Assert.Empty(m_seen)
         Assert.Contains("Hello again - " & Stamp() & ".tif", SavedFiles())
         Assert.Equal({"c.eml"}, Directory.GetFiles(Path.Combine(m_mailbox, "Deleted Items"), "*.eml").Select(AddressOf Path.GetFileName))
         ' AutomaticMode off: nothing is saved, though the subscription stays.
@@ -245,7 +248,7 @@ Public Class ModuleTests
     End Function
 
     Private Shared Function Stamp() As String
-        Return New DateTimeOffset(2024, 1, 3, 13, 30, 0, TimeSpan.Zero).LocalDateTime.ToString("yyyy-MM-dd hh-mm")
+        Return New DateTimeOffset(2024, 1, 3, 13, 30, 0, TimeSpan.Zero).LocalDateTime.ToString("yyyy-MM-dd HH-mm")
     End Function
 
     Private Shared Sub WaitFor(condition As Func(Of Boolean))

@@ -358,13 +358,19 @@ Public Class OptionsPageTests
         AddMail(mailbox, "Inbox", "b.eml", Eml("Invoice 2", "Hello.", "data.bin", Bytes("1234")))
         AddMail(mailbox, "Inbox", "c.eml", Eml("Newsletter", "Hello."))
         AddMail(mailbox, "Archive", "d.eml", Eml("Invoice 3", "Hello."))
-        ' per opening: list noted, folders chosen (1st) or Cancel pressed at once (2nd: it then closes), run, progress, OK
+        ' per opening: list noted, folders chosen (1st) or Cancel pressed at once (2nd: it then closes), run, progress, OK;
+        ' the 1st runs again with a failing mail whose category holds the exception category's name
         Dim runs = 0, seen = ""
         Dim steps = Sub(f As Form)
                         runs += 1
                         seen &= Items("lstFolderName", f) & ";"
                         If runs = 1 Then Press("cmdMultiFolder", f) Else Later(f, Sub() Press("cmdCancel", f))
                         Press("cmdProcessNow", f)
+                        If runs = 1 Then
+                            Dim late = AddMail(mailbox, "Inbox", "f.eml", Eml("Invoice 5", "Hello.", "data.bin", Bytes("1234")))
+                            late.Categories = "IMS Failed before" : late.Save()
+                            Press("cmdProcessNow", f)
+                        End If
                         Dim bar = Ctl(Of ProgressBar)("ProgressBar1", f)
                         seen &= bar.Value & "/" & bar.Maximum & ";"
                         If runs = 1 Then Press("cmdOK", f) Else seen &= f.DialogResult.ToString() & ";"
@@ -374,11 +380,12 @@ Public Class OptionsPageTests
             Open()
             Press("cmdProcessNow2")
             Assert.Null(m_error)
-            ' saved: Invoice 1 and its attachment, Invoice 3; Invoice 2's attachment fails; the newsletter is filtered out
+            ' saved (twice): Invoice 1 and its attachment, Invoice 3; Invoice 2's and 5's attachments fail; the newsletter is filtered out
             Assert.Equal(5, SavedFiles().Length)
-            Assert.Equal(2, Printed().Count)
+            Assert.Equal(4, Printed().Count)
             Assert.All(Printed(), Sub(m) Assert.True(m.StartsWith("to AutoPrint: Print:") AndAlso File.Exists(m.Substring(20))))
             Assert.Equal("IMS Failed", New Outlook.Application().GetNamespace("MAPI").GetItemFromID("Failed/b.eml").Categories)
+            Assert.Equal("IMS Failed before; IMS Failed", New Outlook.Application().GetNamespace("MAPI").GetItemFromID("Failed/f.eml").Categories)
             Assert.Equal({"a.eml", "c.eml"}, Directory.GetFiles(Path.Combine(mailbox, "Inbox"), "*.eml").Select(AddressOf Path.GetFileName).OrderBy(Function(n) n))
             Assert.Equal("2|Archive|Inbox|Inbox|" & mailbox, Prefs("ProcessNowFolderCount", "ProcessNowFolderName1", "ProcessNowFolderName2", "ProcessNowFolderEntryId2", "ProcessNowFolderStoreId2"))
             For i = 1 To 50
@@ -393,7 +400,7 @@ Public Class OptionsPageTests
         End Using
         Assert.Null(m_error)
         Assert.Equal(";3/3;Archive,Inbox;1/2;OK;", seen)
-        Assert.Equal(3, Printed().Count)
-        Assert.Contains("Invoice 4", Printed()(2))
+        Assert.Equal(5, Printed().Count)
+        Assert.Contains("Invoice 4", Printed()(4))
     End Sub
 End Class

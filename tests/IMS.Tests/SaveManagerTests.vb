@@ -9,7 +9,7 @@ Public Class SaveManagerTests
     Public Sub SavesEmailAndAttachmentsAsTiffWithIndex()
         Dim mail = AddMail(NewMailbox(), "Inbox", "a.eml", Eml("R&D report", "Hello Bob, the figures are attached.", "notes.txt", Bytes("Some notes"), "summary.pdf", PdfBytes("Summary page one", "Summary page two")))
         Dim result = Save(mail)
-        Dim name = "R&D report - " & Received.ToString("yyyy-MM-dd hh-mm")
+        Dim name = "R&D report - " & Received.ToString("yyyy-MM-dd HH-mm")
         Assert.Equal(Path.Combine(SaveFolder(), name & ".tif"), result)
         AssertSaved(name & ".tif", name & ".xml", name & "-notes.tif", name & "-summary.tif")
         Dim xml = File.ReadAllText(Path.ChangeExtension(result, ".xml"))
@@ -51,7 +51,7 @@ Public Class SaveManagerTests
             "rich.rtf", Bytes("{\rtf1\ansi Rtf text\par}"), 1, "plain.txt", Bytes("Plain text"), 1, "table.csv", Bytes("a,b" & vbCrLf & "1,2"), 1,
             "book.xlsx", XlsxBytes("Cell text"), 1, "deck.pptx", PptxBytes("Slide one", "Slide two"), 2, "pic.png", ImageBytes(ImageFormat.Png), 1,
             "photo.jpg", ImageBytes(ImageFormat.Jpeg), 1, "anim.gif", ImageBytes(ImageFormat.Gif), 1, "bitmap.bmp", ImageBytes(ImageFormat.Bmp), 1,
-            "scan.tif", ImageBytes(ImageFormat.Tiff), 1, "flyer.pub", Bytes("Publisher flyer text"), 1}
+            "scan.tif", ImageBytes(ImageFormat.Tiff), 1, "flyer.pub", Bytes("Publisher flyer text"), 1, "wide.xlsx", WideXlsxBytes(27), 1}
         Dim attachments As New List(Of Object)
         For i = 0 To cases.Length - 1 Step 3
             attachments.Add(cases(i)) : attachments.Add(cases(i + 1))
@@ -71,34 +71,27 @@ Public Class SaveManagerTests
     <Fact>
     Public Sub ZipAttachmentConvertsEachEntryAndReportsProgress()
         Dim mailbox = NewMailbox()
-        Dim zip = ZipBytes("a.txt", Bytes("Zipped text"), "b.png", ImageBytes(ImageFormat.Png), "nested.zip", ZipBytes("c.rtf", Bytes("{\rtf1 Nested\par}")))
+        Dim zip = ZipBytes("nested.zip", ZipBytes("c.rtf", Bytes("{\rtf1 Nested\par}")), "inner.msg", MsgBytes(), "a.txt", Bytes("Zipped text"), "b.png", ImageBytes(ImageFormat.Png))
         Dim mail = AddMail(mailbox, "Inbox", "a.eml", Eml("Zip", "Body", "bundle.zip", zip))
         Dim seen As New List(Of String), manager As New CSaveManager()
         AddHandler manager.Progress, Sub(text) seen.Add(text)
         Dim result = Save(mail, manager)
-        For Each entry In {"a", "b", "c"}
-            Assert.True(File.Exists(result.Replace(".tif", "-" & entry & ".tif")), entry)
-        Next
+        ' Each name stands at the place of its own file: a nested zip's entries, a message before its attachment.
         Dim xml = File.ReadAllText(Path.ChangeExtension(result, ".xml"))
-        Assert.Contains("<Attachment1>a.txt</Attachment1>", xml)
-        Assert.Contains("<Attachment2>b.png</Attachment2>", xml)
-        Assert.Contains("<Attachment3>c.rtf</Attachment3>", xml)
-        Assert.DoesNotContain("bundle.zip", xml)
+        Dim names = {"c.rtf", "inner.msg", "deep.txt", "a.txt", "b.png"}
+        For i = 0 To names.Length - 1
+            Assert.Contains("<Attachment" & (i + 1) & ">" & names(i) & "</Attachment", xml)
+        Next
+        Assert.Equal({1, 1, 2, 1, 1}, names.Select(Function(n) TiffPages(result.Replace(".tif", "-" & Path.GetFileNameWithoutExtension(n) & ".tif")).Count))
+        Assert.DoesNotContain("zip<", xml)
         Assert.Equal({"Email: Zip", "Attachment: bundle.zip"}, seen.Take(2))
-        Assert.Equal({".txt", ".png", ".zip", ".rtf"}, seen.Skip(2).Select(Function(t) If(t.StartsWith("Zipped Attachment: "), Path.GetExtension(t), t)))
+        Assert.Equal({".zip", ".rtf", ".msg", "Attachment: deep.txt", ".txt", ".png"}, seen.Skip(2).Select(Function(t) If(t.StartsWith("Zipped Attachment: "), Path.GetExtension(t), t)))
     End Sub
 
     <Fact>
     Public Sub MsgAttachmentConvertsTheMessageAndItsOwnAttachment()
         Dim mailbox = NewMailbox()
-        Dim msg As New MemoryStream()
-        Using inner As New MsgKit.Email(New MsgKit.Sender("carl@example.com", "Carl"), "Inner subject")
-            inner.Recipients.AddTo("bob@example.com", "Bob")
-            inner.BodyText = "Inner body"
-            inner.Attachments.Add(New MemoryStream(Bytes(String.Join(vbCrLf, Enumerable.Repeat("Long nested line", 60)))), "deep.txt")
-            inner.Save(msg)
-        End Using
-        Dim result = Save(AddMail(mailbox, "Inbox", "a.eml", Eml("Forward", "Body", "inner.msg", msg.ToArray())))
+        Dim result = Save(AddMail(mailbox, "Inbox", "a.eml", Eml("Forward", "Body", "inner.msg", MsgBytes())))
         Dim xml = File.ReadAllText(Path.ChangeExtension(result, ".xml"))
         Assert.Contains(">inner.msg</Attachment", xml)
         Assert.Contains(">deep.txt</Attachment", xml)
@@ -282,6 +275,24 @@ Public Class SaveManagerTests
         Assert.False(IO.File.Exists(file))
         Assert.False(GlobalShared.MyDeleteFile(file))
     End Sub
+
+    ' A .msg with a 60-line attachment deep.txt.
+    Private Shared Function MsgBytes() As Byte()
+        Dim msg As New MemoryStream()
+        Using inner As New MsgKit.Email(New MsgKit.Sender("carl@example.com", "Carl"), "Inner subject")
+            inner.Recipients.AddTo("bob@example.com", "Bob")
+            inner.BodyText = "Inner body"
+            inner.Attachments.Add(New MemoryStream(Bytes(String.Join(vbCrLf, Enumerable.Repeat("Long nested line", 60)))), "deep.txt")
+            inner.Save(msg)
+        End Using
+        Return msg.ToArray()
+    End Function
+
+    ' A workbook whose first row holds the numbers 1 to columns, in columns A, B, ... Z, AA, ...
+    Private Shared Function WideXlsxBytes(columns As Integer) As Byte()
+        Dim cells = Enumerable.Range(1, columns).Select(Function(c) "<c r=""" & If(c > 26, "A", "") & ChrW(64 + (c - 1) Mod 26 + 1) & "1""><v>" & c & "</v></c>")
+        Return ZipBytes("xl/worksheets/sheet1.xml", Bytes("<worksheet xmlns=""http://schemas.openxmlformats.org/spreadsheetml/2006/main""><sheetData><row r=""1"">" & String.Concat(cells) & "</row></sheetData></worksheet>"))
+    End Function
 
     Private Shared Function Save(mail As Outlook.MailItem, Optional manager As CSaveManager = Nothing, Optional seen As List(Of String) = Nothing) As String
         Using answerer As New DialogAnswerer()

@@ -178,6 +178,8 @@ Public Class DialogAnswerer
                     form.Close()
                     Continue For
                 End If
+                ' Mono's file dialog hangs when closed while its thumbnail thread is still at work.
+                If form.GetType().Name = "DialogForm" AndAlso m_visits(form) < 5 Then Continue For
                 Dim field = form.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)
                 Seen.Add(form.Text & If(field Is Nothing, "", ": " & CStr(field.GetValue(form))))
                 If m_answer Is Nothing OrElse Not m_answer(form) Then

@@ -186,7 +186,7 @@ Partial Public Class CSaveManager
 
 CatchAll:
         strEmailFrom = "Error occurred.  Reason: " & Err.Description
-        YSUtil_MsgBox(strEmailFrom, MsgBoxResult.Ok, m_section & ".FilterCheck")
+        YSUtil_MsgBox(strEmailFrom, MsgBoxStyle.OkOnly, m_section & ".FilterCheck")
 
     End Function
 
@@ -268,7 +268,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".IsItSignedOrEncrypted")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".IsItSignedOrEncrypted")
 
     End Function
 
@@ -1076,7 +1076,7 @@ CatchAll:
 
 ' Any error shows the step marker and returns "". The lists are not cleared on this path.
 CatchAll:
-        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveEmail")
+        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveEmail")
 
         SaveEmailAsPDF = ""
 
@@ -1197,7 +1197,7 @@ CatchAll:
 
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred at " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveEmailWithAttachment")
+        YSUtil_MsgBox("Error occurred at " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveEmailWithAttachment")
 
         SaveEmailWithAttachment = result
 
@@ -1269,7 +1269,7 @@ CatchAll:
 
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".RemoveEmailHeader")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".RemoveEmailHeader")
 
     End Sub
     ''' <summary>
@@ -1359,7 +1359,7 @@ CatchAll:
         Exit Sub
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".PrependAccountName")
+        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".PrependAccountName")
 
     End Sub
     ''' <summary>
@@ -1390,7 +1390,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".AddPageNumbers")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".AddPageNumbers")
 
         AddPageNumbers = res
     End Function
@@ -1413,7 +1413,7 @@ CatchAll:
                 End If
                 r = Nothing
             Else
-                YSUtil_MsgBox("Error occurred.  Reason: No pattern specified.", MsgBoxResult.Ok, m_section & ".FindRegularExpressionMatch")
+                YSUtil_MsgBox("Error occurred.  Reason: No pattern specified.", MsgBoxStyle.OkOnly, m_section & ".FindRegularExpressionMatch")
             End If
         End If
 
@@ -1421,11 +1421,11 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".FindRegularExpressionMatch")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".FindRegularExpressionMatch")
 
         Err.Clear()
 
-        YSUtil_MsgBox("Continuing...", MsgBoxResult.Ok, m_section & ".FindRegularExpressionMatch")
+        YSUtil_MsgBox("Continuing...", MsgBoxStyle.OkOnly, m_section & ".FindRegularExpressionMatch")
 
         ReplaceRegularExpressionMatch = replaceWith
 
@@ -1488,7 +1488,7 @@ CatchAll:
 
 CatchAll:
         YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " &
-            Err.Description, MsgBoxResult.Ok, m_section & ".FetchMailboxOwnerName")
+            Err.Description, MsgBoxStyle.OkOnly, m_section & ".FetchMailboxOwnerName")
 
         FetchMailboxOwnerName = myOwnerName
     End Function
@@ -1564,7 +1564,7 @@ CatchAll:
         If Err.Number Then
             PdfStart = "Error occurred: Could not save as PDF.  Reason: " & Err.Description &
                 "; Saving to " & myPDFEmailFilePath & "; " & "Continuing..."
-            YSUtil_MsgBox(PdfStart, MsgBoxResult.Ok, m_section & ".SafeSaveAsPDF")
+            YSUtil_MsgBox(PdfStart, MsgBoxStyle.OkOnly, m_section & ".SafeSaveAsPDF")
             Err.Clear()
 
             exportFormat = Word.WdExportFormat.wdExportFormatPDF
@@ -1572,7 +1572,7 @@ CatchAll:
             myWordDoc.ExportAsFixedFormat(myPDFEmailFilePath, exportFormat)
             If Err.Number Then
                 PdfStart = "Error occurred.  Could not export as PDF.  Reason: " & Err.Description
-                YSUtil_MsgBox(PdfStart, MsgBoxResult.Ok, m_section & ".SafeSaveAsPDF")
+                YSUtil_MsgBox(PdfStart, MsgBoxStyle.OkOnly, m_section & ".SafeSaveAsPDF")
 
                 myPDFSaved = False
             End If
@@ -1651,7 +1651,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok,
+        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly,
             m_section & ".AdjustCompressionAndVersion")
         If Not myPDFDoc Is Nothing Then
             myPDFDoc.Close()
@@ -1753,7 +1753,7 @@ CatchAll:
             Dim customFormat As String
             Dim myOriginalDateTime As Date
 
-            customFormat = GetSetting(YSUtil_GetAppTitle(), m_section, "AutomaticRenameDateTimeFormat", "yyyy/MM/dd hh:mm")
+            customFormat = GetSetting(YSUtil_GetAppTitle(), m_section, "AutomaticRenameDateTimeFormat", "yyyy/MM/dd HH:mm")
             myOriginalDateTime = olEmail.ReceivedTime
             GlobalShared.WriteToLog("RenameIt", "Replacement Date: " & myOriginalDateTime.ToString(customFormat))
 
@@ -1765,7 +1765,7 @@ CatchAll:
 
             myNewDateTime = myOriginalDateTime.ToString(customFormat)
             ' Slashes and colons may not appear in a Windows file name, so they become hyphens.
-            ' With the default format yyyy/MM/dd hh:mm the text comes out as yyyy-MM-dd hh-mm.
+            ' With the default format yyyy/MM/dd HH:mm the text comes out as yyyy-MM-dd HH-mm.
             myNewDateTime = Replace(myNewDateTime, "/", "-")
             myNewDateTime = Replace(myNewDateTime, ":", "-")
             outlookMessageFormat = Replace(outlookMessageFormat, "<received date>", myNewDateTime, , , CompareMethod.Text)
@@ -1869,7 +1869,7 @@ CatchAll:
 CatchAll:
         ' On any error the result is "", and both callers then fall back to the subject-based file
         ' name.
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".RenameIt")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".RenameIt")
 
         RenameIt = myNewFileName
     End Function
@@ -2232,7 +2232,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveAttachmentsAsPDF")
+        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveAttachmentsAsPDF")
 
         SaveAttachmentsAsPDF = result
     End Function
@@ -2304,14 +2304,14 @@ CatchAll:
 
             If Err.Number Then
                 YSUtil_MsgBox("Error occurred: Could not save as PDF.  Reason: " & Err.Description &
-                    "; Continuing...", MsgBoxResult.Ok, m_section & ".SafeSaveDOCAsPDF")
+                    "; Continuing...", MsgBoxStyle.OkOnly, m_section & ".SafeSaveDOCAsPDF")
                 Err.Clear()
 
                 exportFormat = Word.WdExportFormat.wdExportFormatPDF
 
                 myWordDoc.ExportAsFixedFormat(myPDFFullPath, exportFormat)
                 If Err.Number Then
-                    YSUtil_MsgBox("Error occurred.  Could not export as PDF.  Reason: " & Err.Description, MsgBoxResult.Ok,
+                    YSUtil_MsgBox("Error occurred.  Could not export as PDF.  Reason: " & Err.Description, MsgBoxStyle.OkOnly,
                         m_section & ".SafeSaveDOCAsPDF")
                     result = False
                 End If
@@ -2340,7 +2340,7 @@ CatchAll:
 
 CatchAll:
         YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " &
-            Err.Description, MsgBoxResult.Ok, m_section & ".SaveDOCAsPDF")
+            Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveDOCAsPDF")
 
         SaveDOCAsPDF = result
 
@@ -2397,7 +2397,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".ContainsEmbeddedExcel")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".ContainsEmbeddedExcel")
         ContainsEmbeddedExcel = retval
 
     End Function
@@ -2491,13 +2491,13 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveXLSAsPDF")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveXLSAsPDF")
     End Function
 
     ''' <summary>
     ''' i starts at the used-range width and moves right while row 1 has text. An empty cell or a
-    ''' read error steps i back by one. The result is the single letter Chr(65 + i), which stays
-    ''' within A to Z only for i up to 25.
+    ''' read error steps i back by one. The result is the letters of column i (1 is A, 27 is AA),
+    ''' and A when row 1 is empty.
     ''' </summary>
     Private Function ExcelGetLastColumn(ByVal myExcelWorkSheet As Excel.Worksheet) As String
         Dim i As Integer
@@ -2539,7 +2539,12 @@ CatchAll:
 
         Err.Clear()
 
-        ExcelGetLastColumn = Chr(65 + i)
+        If i < 1 Then i = 1
+        ExcelGetLastColumn = ""
+        Do While i > 0
+            ExcelGetLastColumn = Chr(65 + (i - 1) Mod 26) & ExcelGetLastColumn
+            i = (i - 1) \ 26
+        Loop
     End Function
 
     ''' <summary>
@@ -2629,7 +2634,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok,
+        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly,
             m_section & ".SavePPTAsPDF")
 
     End Function
@@ -2658,7 +2663,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveGIFAsPDF")
+        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveGIFAsPDF")
     End Function
 
     ''' <summary>
@@ -2730,7 +2735,7 @@ CatchAll:
 
         Catch ex As Exception
             strMessage = "Error occurred at line " & CStr(errorLine) & ".  Reason: " & ex.GetBaseException.ToString
-            YSUtil_MsgBox(strMessage, MsgBoxResult.Ok, m_section & ".SavePUBAsPDF")
+            YSUtil_MsgBox(strMessage, MsgBoxStyle.OkOnly, m_section & ".SavePUBAsPDF")
         End Try
         GlobalShared.WriteToLog("SavePUBAsPDF", "Saved the publisher file to pdf")
         SavePUBAsPDF = pubSaveSucess
@@ -2777,7 +2782,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveTXTAsPDF")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveTXTAsPDF")
     End Function
 
     ''' <summary>
@@ -2875,7 +2880,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveMSGAsPDF")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveMSGAsPDF")
     End Function
 
     ''' <summary>
@@ -2898,6 +2903,7 @@ CatchAll:
         Dim i As Integer
         Dim listOfOriginalFilenames As New ArrayList()
         Dim listOfAttachments As New ArrayList()
+        Dim nameIndex As Integer
         Dim zipFullPathName As String
         zipFullPathName = zipFileName
 
@@ -2950,6 +2956,7 @@ CatchAll:
             RaiseEvent Progress(myNewFilename)
             GlobalShared.WriteToLog("SaveZipAsPDF", "Working on " & strResult)
             ext = Path.GetExtension(strResult)
+            nameIndex = m_listOfOriginalAttachments.Count
 
             ext = ext.ToLower
             If ext = ".pdf" Then
@@ -2991,12 +2998,14 @@ CatchAll:
                 zipSaved = False
             End If
 
-            ' Original names are added only for entries that converted.
+            ' Original names are added only for entries that converted. A message's name goes in
+            ' at the place of its own PDF, before its attachments' names; a nested zip has added
+            ' its entries' names and adds none of its own.
             If zipSaved = False Then
                 Exit For
-            Else
+            ElseIf ext <> ".zip" Then
                 myNewFilename = CStr(listOfOriginalFilenames.Item(i))
-                m_listOfOriginalAttachments.Add(myNewFilename)
+                m_listOfOriginalAttachments.Insert(nameIndex, myNewFilename)
             End If
         Next
 
@@ -3016,7 +3025,8 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".SaveZIPAsPDF")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".SaveZIPAsPDF")
+        If myZipFile IsNot Nothing Then myZipFile.Close()
     End Function
     ''' <summary>
     ''' Hands one file to the external PrintHelperEx.exe and waits for its answer. Returns the
@@ -3126,7 +3136,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".ConvertToTiff")
+        YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".ConvertToTiff")
 
     End Function
     ''' <summary>
@@ -3157,7 +3167,7 @@ CatchAll:
         Exit Function
 
 CatchAll:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, m_section & ".GetUniqueFileName")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".GetUniqueFileName")
     End Function
 
 #End Region

@@ -94,7 +94,7 @@ Public Module GlobalShared
         Return retValue
 
 ErrorHandler:
-        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.FetchSenderSMTPAddress")
+        YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.FetchSenderSMTPAddress")
         Exit Function
 
     End Function
@@ -115,9 +115,10 @@ ErrorHandler:
         Dim retValue As String
 
         retValue = expression
-        retValue = Replace(retValue, "&amp;", "&")
+        ' "&amp;" goes last, so that an encoded "&lt;" ("&amp;lt;") is not decoded twice.
         retValue = Replace(retValue, "&lt;", "<")
         retValue = Replace(retValue, "&gt;", ">")
+        retValue = Replace(retValue, "&amp;", "&")
 
         XMLDecode = retValue
 
@@ -236,7 +237,7 @@ ErrorHandler:
         Return True
 
 ErrorHandler:
-        YSUtil_MsgBox("Error occurred. lastLineNumber = " & CInt(lastLineNumber) & " Reason: " & Err.Description, MsgBoxResult.Ok, "IMS.ExecuteProgram")
+        YSUtil_MsgBox("Error occurred. lastLineNumber = " & CInt(lastLineNumber) & " Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.ExecuteProgram")
 
         Exit Function
 
