@@ -136,9 +136,12 @@ Namespace Microsoft.Office.Interop.Excel
             Return If(m_cells.TryGetValue(row * 16384L + column, text), text, "")
         End Function
 
-        ' {first row, first column, last row, last column} of an address such as "$A$1:$D$5".
+        ' {first row, first column, last row, last column} of an address such as "$A$1:$D$5". An address
+        ' that is not a cell or a range of cells (e.g. "A1:[1") raises an error, as in Excel.
         Friend Shared Function Area(address As String) As Integer()
-            Dim m = Regex.Matches(address.Replace("$", "").ToUpper(), "([A-Z]+)(\d+)")
+            address = address.Replace("$", "").ToUpper()
+            If Not Regex.IsMatch(address, "^[A-Z]+\d+(:[A-Z]+\d+)?$") Then Throw New COMException("Exception from HRESULT: 0x800A03EC")
+            Dim m = Regex.Matches(address, "([A-Z]+)(\d+)")
             Dim column = Function(letters As String) letters.Aggregate(0, Function(n, c) n * 26 + AscW(c) - 64)
             Return {CInt(m(0).Groups(2).Value), column(m(0).Groups(1).Value), CInt(m(m.Count - 1).Groups(2).Value), column(m(m.Count - 1).Groups(1).Value)}
         End Function
@@ -156,10 +159,8 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
-        ' An address that is not a cell or a range of cells (e.g. "A1:[1") raises an error, as in Excel.
         Public ReadOnly Property Range(Cell1 As String) As Excel.Range
             Get
-                If Not Regex.IsMatch(Cell1, "^\$?[A-Za-z]+\$?\d+(:\$?[A-Za-z]+\$?\d+)?$") Then Throw New COMException("Exception from HRESULT: 0x800A03EC")
                 Dim a = Area(Cell1)
                 Return New Excel.Range(Me, a(0), a(1), a(2), a(3))
             End Get
