@@ -7,7 +7,7 @@ set -euo pipefail
 mailbox="$(realpath -m "$1")"
 cd "$(dirname "$0")/.."
 exe=stubs/EngineHost/bin/Debug/EngineHost.exe
-if [ ! -f "$exe" ] || [ -n "$(find 003_IMS/src 002_IMSProp/src ElnetoShared stubs \( -name bin -o -name obj \) -prune -o -type f -newer "$exe" -print -quit)" ]; then
+if [ ! -f "$exe" ] || [ -n "$(find IMS IMSProp ElnetoShared stubs \( -name bin -o -name obj \) -prune -o -type f -newer "$exe" -print -quit)" ]; then
   bash tools/setup.sh >&2
   dotnet build stubs/EngineHost/EngineHost.vbproj -v q -nologo >&2
 fi
