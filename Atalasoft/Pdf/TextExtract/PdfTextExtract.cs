@@ -41,7 +41,7 @@ namespace Atalasoft.Pdf.TextExtract
             m_disposed = false;
         }
 
-        public void jx()
+        public void FinalizeNow()
         {
             GC.SuppressFinalize(this);
             // The GC will not finalize this again, because suppression came first.

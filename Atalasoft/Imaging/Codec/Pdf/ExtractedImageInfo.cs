@@ -1,9 +1,5 @@
 using System.Drawing.Drawing2D;
 
-using Atalasoft.Imaging;
-using Atalasoft.Imaging.Codec.Pdf;
-
-
 namespace Atalasoft.Imaging.Codec.Pdf {
     /// <summary>
     /// Pairs an image taken from a page with the matrix that places it in page space.

@@ -1,10 +1,6 @@
 using System;
 using System.Reflection;
 
-using Atalasoft;
-using Atalasoft.Imaging;
-using Atalasoft.Imaging.Codec.Pdf;
-
 namespace Atalasoft.Imaging.Codec.Pdf {
     public class PageCollection:Pages {
         /// <summary>
@@ -15,7 +11,7 @@ namespace Atalasoft.Imaging.Codec.Pdf {
         /// <summary>
         /// Takes this object off the finalizer queue, then calls Finalize through reflection.
         /// </summary>
-        public void jp() {
+        public void FinalizeNow() {
             GC.SuppressFinalize(this);
             typeof(object).GetMethod("Finalize", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(this, null);
         }

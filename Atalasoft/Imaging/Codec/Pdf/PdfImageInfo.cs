@@ -1,7 +1,3 @@
-using Atalasoft;
-using Atalasoft.Imaging;
-using Atalasoft.Imaging.Codec.Pdf;
-
 namespace Atalasoft.Imaging.Codec.Pdf
 {
     /// <summary>

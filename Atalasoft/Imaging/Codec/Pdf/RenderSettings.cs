@@ -6,8 +6,7 @@ namespace Atalasoft.Imaging.Codec.Pdf {
     /// </summary>
     public class ColorRenderSettings {
         public ColorRenderSettings() {
-            Color c = Color.White;
-            m_back = c;
+            m_back = Color.White;
             m_rm = ColorTransformationMode.HighSpeed;
         }
         public Color BackColor { get { return m_back; } set { m_back = value; } }

@@ -1,8 +1,3 @@
-using Atalasoft;
-using Atalasoft.Imaging;
-using Atalasoft.Imaging.Codec.Pdf;
-
-
 namespace Atalasoft.Imaging.Codec.Pdf {
     /// <summary>
     /// Holds no data; constructing it has no side effects.
