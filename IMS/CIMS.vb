@@ -28,7 +28,7 @@ Public Class CIMS
     Private m_langStrings As Collection
 
     ' ----------------------------------------------------------------
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         m_engine = Nothing
     End Sub
 
@@ -126,9 +126,9 @@ ErrHandler:
         Dim sFolderEntryId As String
         Dim sFolderStoreId As String
         Dim sFolderPath As String
-        Dim step_Renamed As Integer
+        Dim lastStep As Integer
 
-        step_Renamed = 4
+        lastStep = 4
         ' -1 marks settings that were never written. The first explorer to open stores the default
         ' store's Inbox as folder 1 and an "IMS\" save path.
         iCount = GetSetting(YSUtil_GetAppTitle, m_section, "FolderCount", -1)
@@ -138,18 +138,18 @@ ErrHandler:
             Dim olNamespace As Outlook.NameSpace
             Dim sPath As String
 
-            step_Renamed = 6
+            lastStep = 6
             olNamespace = m_engine.olApp.GetNamespace("MAPI")
-            step_Renamed = 8
+            lastStep = 8
             olFolder = olNamespace.GetDefaultFolder(Outlook.OlDefaultFolders.olFolderInbox)
-            step_Renamed = 10
+            lastStep = 10
             sFolderPath = olFolder.FolderPath
-            step_Renamed = 12
+            lastStep = 12
             sFolderEntryId = olFolder.EntryID
-            step_Renamed = 14
+            lastStep = 14
             sFolderStoreId = olFolder.StoreID
 
-            step_Renamed = 16
+            lastStep = 16
             SaveSetting(YSUtil_GetAppTitle, m_section, "FolderCount", 1)
             ' The folder keys are numbered 1 to FolderCount, so the count and the numbered keys
             ' must be kept in step.
@@ -165,7 +165,7 @@ ErrHandler:
         Exit Sub
 ErrHandler:
         ' The message shows the last step value reached.
-        YSUtil_MsgBox("Error occurred at line " & step_Renamed & ".  Reason:" & Err.Description, MsgBoxStyle.OkOnly, "IMS.EnsureDefaultSettings")
+        YSUtil_MsgBox("Error occurred at line " & lastStep & ".  Reason:" & Err.Description, MsgBoxStyle.OkOnly, "IMS.EnsureDefaultSettings")
         Err.Clear()
     End Sub
 
@@ -264,24 +264,22 @@ ErrHandler:
         Dim objOutlook As Outlook.Application
         Dim objOL As Outlook.MailItem
         Dim objCurrItem As Object
-        Dim iFolder As Integer
+        Dim iItem As Integer
         Dim selObjects As Outlook.Selection
         Dim savename As String
         Dim sMarkEmailCategoryValue As String
-        Dim step_Renamed As Integer
+        Dim lastStep As Integer
 
-        Dim iDeleteFlag As Integer
+        Dim iSuppressMessage As Integer
         Dim filename As String
         Dim iPrintWanted As Integer
         Dim bUnReadWanted As Boolean
         Dim iExecuteWanted As Integer
         Dim inspector As Outlook.Inspector
         Dim iPostProcess As Integer
-        Dim i As Integer
         Dim bFileExists As Boolean
 
-        step_Renamed = 2
-        i = 0
+        lastStep = 2
 
         ' m_saveManager is declared WithEvents, so its Progress events reach
         ' m_saveManager_Progress. A new instance is made on every click.
@@ -290,7 +288,7 @@ ErrHandler:
         ' Any button id other than the inspector button is handled as the explorer button.
         If buttonId = m_inspectorButton Then 'The save button on the inspector was clicked
 
-            step_Renamed = 4
+            lastStep = 4
             objOutlook = m_engine.olApp
             inspector = objOutlook.ActiveInspector()
 
@@ -323,7 +321,7 @@ ErrHandler:
 
                 End If
 
-                step_Renamed = 6
+                lastStep = 6
                 'Instantiate here in case user cancels above
                 m_frmProgress = New frmProgress
 
@@ -332,15 +330,15 @@ ErrHandler:
                 ' An empty name from SaveEmailAsPDF means the save failed. Unlike the explorer and
                 ' automatic paths, this path never moves the email to the exception folder.
                 If savename = "" Then
-                    step_Renamed = 8
-                    iDeleteFlag = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressWarningsWanted", "0")
+                    lastStep = 8
+                    iSuppressMessage = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressWarningsWanted", "0")
 
-                    If iDeleteFlag = 0 Then
+                    If iSuppressMessage = 0 Then
                         'Display a message indicating the email failed to save and remains in inbox
                         MsgBox(YSUtil_GetHelpForControl(m_langStrings, 235), MsgBoxStyle.OkOnly, m_friendlyName)
                     End If
 
-                    step_Renamed = 10
+                    lastStep = 10
                     ' An empty stored value, or the default "(none)" that the options page offers,
                     ' skips the category.
                     sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintFailureCategory", "(none)")
@@ -353,7 +351,7 @@ ErrHandler:
                     'savename contains the full pathname to the file to be printed or emailed
                     'The file to be printed needs to be moved to a permanent location.  It is deleted in the autoprint process
 
-                    step_Renamed = 14
+                    lastStep = 14
                     If filename <> "" Then
                         If My.Computer.FileSystem.FileExists(savename) Then
                             bFileExists = True
@@ -371,8 +369,8 @@ ErrHandler:
                             End If
                         End If
 
-                        iDeleteFlag = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
-                        If iDeleteFlag = 0 Then
+                        iSuppressMessage = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
+                        If iSuppressMessage = 0 Then
                             'Display a message indicating the email was saved
                             MsgBox(YSUtil_GetHelpForControl(m_langStrings, 236) & filename, MsgBoxStyle.OkOnly, m_friendlyName)
                         End If
@@ -382,8 +380,8 @@ ErrHandler:
                         ' chosen path, not the generated one.
                         savename = filename
                     Else
-                        iDeleteFlag = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
-                        If iDeleteFlag = 0 Then
+                        iSuppressMessage = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
+                        If iSuppressMessage = 0 Then
                             'Display a message indicating the email was saved
                             MsgBox(YSUtil_GetHelpForControl(m_langStrings, 236) & savename, MsgBoxStyle.OkOnly, m_friendlyName)
                         End If
@@ -392,14 +390,14 @@ ErrHandler:
 
                     End If
 
-                    step_Renamed = 16
+                    lastStep = 16
                     iExecuteWanted = GetSetting(YSUtil_GetAppTitle, m_section, "ExecuteWanted", "0")
                     ' This path runs the program before printing. The explorer path prints first.
                     If iExecuteWanted Then
                         ExecuteProgram(savename)
                     End If
 
-                    step_Renamed = 18
+                    lastStep = 18
                     iPrintWanted = GetSetting(YSUtil_GetAppTitle, m_section, "PrintWanted", "0")
                     If iPrintWanted Then
                         WriteToLog("ButtonAction", "Printing: " & savename)
@@ -412,25 +410,25 @@ ErrHandler:
                 m_frmProgress.Close()
                 m_frmProgress = Nothing
 
-                step_Renamed = 20
+                lastStep = 20
                 If savename <> "" Then
                     ' PostProcess defaults to 1. Mode 0 marks the email read, 1 restores the
                     ' unread state captured before saving, and 2 deletes the email. Any other
                     ' value leaves the email as it is.
-                    iPostProcess = GetSetting(YSUtil_GetAppTitle, m_section, "PostProcess", 1)
-                    If iPostProcess = 0 Then
+                    iPostProcess = GetSetting(YSUtil_GetAppTitle, m_section, "PostProcess", m_optPostProcessing_unread)
+                    If iPostProcess = m_optPostProcessing_read Then
                         If objOL.UnRead Then
                             objOL.UnRead = False
                             objOL.Save()
                         End If
-                    ElseIf iPostProcess = 1 Then
+                    ElseIf iPostProcess = m_optPostProcessing_unread Then
                         If bUnReadWanted Then
                             If objOL.UnRead = False Then
                                 objOL.UnRead = True
                                 objOL.Save()
                             End If
                         End If
-                    ElseIf iPostProcess = 2 Then
+                    ElseIf iPostProcess = m_optPostProcessing_delete Then
                         'Disable YPFilterCheck function to prevent the double saving of this email
                         SaveSetting(YSUtil_GetAppTitle, YSUtil_GetAppTitle, "YPTemporarilyDisabled", CStr(True))
                         objOL.Delete()
@@ -447,7 +445,7 @@ ErrHandler:
 
         Else
             'The save button on the explorer window was clicked
-            step_Renamed = 200
+            lastStep = 200
             ' Looked up once for the whole selection, not once per item.
             olExceptionFolder = GetExceptionFolder()
             selObjects = CType(m_engine.olApp, Outlook.Application).ActiveExplorer.Selection
@@ -461,13 +459,13 @@ ErrHandler:
             m_frmProgress.ProgressBar1.Visible = True
 
             ' The loop walks the selection from the last item to the first. The progress value
-            ' still climbs: with 5 items selected, iFolder 5 gives 1 and iFolder 1 gives 5, which
+            ' still climbs: with 5 items selected, iItem 5 gives 1 and iItem 1 gives 5, which
             ' equals Maximum.
-            For iFolder = selObjects.Count To 1 Step -1
-                step_Renamed = 202
-                m_frmProgress.ProgressBar1.Value = selObjects.Count - iFolder + 1
+            For iItem = selObjects.Count To 1 Step -1
+                lastStep = 202
+                m_frmProgress.ProgressBar1.Value = selObjects.Count - iItem + 1
 
-                objCurrItem = selObjects.Item(iFolder)
+                objCurrItem = selObjects.Item(iItem)
                 If OutlookTypeName(objCurrItem) = "MailItem" Then
                     objOL = objCurrItem
 
@@ -498,7 +496,7 @@ ErrHandler:
                         
                     End If
 
-                    step_Renamed = 204
+                    lastStep = 204
 
                     savename = m_saveManager.SaveEmailAsPDF(objOL)
 
@@ -507,25 +505,25 @@ ErrHandler:
                     ' entry id is stored.
                     If savename = "" Then
                         WriteToLog("ButtonAction", "Failed to save email from explorer selection: " & objOL.Subject)
-                        step_Renamed = 206
+                        lastStep = 206
                         sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintFailureCategory", "(none)")
                         WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
                         If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" Then
                             objOL.Categories = sMarkEmailCategoryValue
                         End If
 
-                        step_Renamed = 210
+                        lastStep = 210
                         m_saveManager.MoveTheEmail(objOL, olExceptionFolder)
 
                     Else
                         'savename contains the full pathname to the file to be printed or emailed
                         'The file to be printed needs to be moved to a permanent location.  It is deleted in the autoprint process
-                        step_Renamed = 212
+                        lastStep = 212
                         ' If the generated file is missing, nothing below runs: no message, no
                         ' printing, no post-processing and no success category.
                         If My.Computer.FileSystem.FileExists(savename) Then
                             If filename <> "" Then
-                                step_Renamed = 214
+                                lastStep = 214
                                 If My.Computer.FileSystem.FileExists(savename) Then
                                     bFileExists = True
                                     If savename <> filename Then
@@ -535,8 +533,8 @@ ErrHandler:
                                     End If
                                 End If
 
-                                iDeleteFlag = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
-                                If iDeleteFlag = 0 Then
+                                iSuppressMessage = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
+                                If iSuppressMessage = 0 Then
                                     'Display a message indicating the email was saved
                                     MsgBox(YSUtil_GetHelpForControl(m_langStrings, 236) & filename, MsgBoxStyle.OkOnly, m_friendlyName)
                                 End If
@@ -544,8 +542,8 @@ ErrHandler:
                                 WriteToLog("ButtonAction", "File moved to " & filename)
                                 savename = filename
                             Else
-                                iDeleteFlag = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
-                                If iDeleteFlag = 0 Then
+                                iSuppressMessage = GetSetting(YSUtil_GetAppTitle, m_section, "ExceptionSuppressSuccessWanted", "0")
+                                If iSuppressMessage = 0 Then
                                     'Display a message indicating the email was saved
                                     MsgBox(YSUtil_GetHelpForControl(m_langStrings, 236) & savename, MsgBoxStyle.OkOnly, m_friendlyName)
                                 End If
@@ -553,35 +551,35 @@ ErrHandler:
                                 WriteToLog("ButtonAction", "File saved to " & savename)
                             End If
 
-                            step_Renamed = 216
+                            lastStep = 216
                             iPrintWanted = GetSetting(YSUtil_GetAppTitle, m_section, "PrintWanted", "0")
                             If iPrintWanted Then
                                 WriteToLog("ButtonAction", "Printing: " & savename)
                                 m_engine.YSSendMessageToModule("AutoPrint", "Print:" & savename)
                             End If
 
-                            step_Renamed = 218
+                            lastStep = 218
                             iExecuteWanted = GetSetting(YSUtil_GetAppTitle, m_section, "ExecuteWanted", "0")
                             If iExecuteWanted Then
                                 ExecuteProgram(savename)
                             End If
 
-                            step_Renamed = 220
+                            lastStep = 220
                             If savename <> "" Then
-                                iPostProcess = GetSetting(YSUtil_GetAppTitle, m_section, "PostProcess", 1)
-                                If iPostProcess = 0 Then
+                                iPostProcess = GetSetting(YSUtil_GetAppTitle, m_section, "PostProcess", m_optPostProcessing_unread)
+                                If iPostProcess = m_optPostProcessing_read Then
                                     If objOL.UnRead Then
                                         objOL.UnRead = False
                                         objOL.Save()
                                     End If
-                                ElseIf iPostProcess = 1 Then
+                                ElseIf iPostProcess = m_optPostProcessing_unread Then
                                     If bUnReadWanted Then
                                         If objOL.UnRead = False Then
                                             objOL.UnRead = True
                                             objOL.Save()
                                         End If
                                     End If
-                                ElseIf iPostProcess = 2 Then
+                                ElseIf iPostProcess = m_optPostProcessing_delete Then
                                     'Disable YPFilterCheck function to prevent the double saving of this email
                                     SaveSetting(YSUtil_GetAppTitle, YSUtil_GetAppTitle, "YPTemporarilyDisabled", CStr(True))
                                     objOL.Delete()
@@ -593,7 +591,7 @@ ErrHandler:
                                 sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintSuccessCategory", "(none)")
                                 WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
                                 ' A deleted email (PostProcess 2) is gone and takes no category.
-                                If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" And iPostProcess <> 2 Then
+                                If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" And iPostProcess <> m_optPostProcessing_delete Then
                                     objOL.Categories = sMarkEmailCategoryValue
                                 End If
 
@@ -601,7 +599,7 @@ ErrHandler:
                         End If
                     End If
 
-                    step_Renamed = 222
+                    lastStep = 222
                     YSUtil_DestroyComObject(objOL)
                     objOL = Nothing
 
@@ -623,14 +621,14 @@ ErrHandler:
         Exit Function
 
 ErrHandler:
-        ' step_Renamed is the last checkpoint reached, not a source line number.
-        YSUtil_MsgBox("Error occurred at line " & step_Renamed & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.ButtonAction")
+        ' lastStep is the last checkpoint reached, not a source line number.
+        YSUtil_MsgBox("Error occurred at line " & lastStep & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.ButtonAction")
         If m_frmProgress IsNot Nothing Then
             m_frmProgress.Close()
         End If
         m_frmProgress = Nothing
-        ' i is set only to 0, so an error always returns 0.
-        ButtonAction = i 'Function return value must be set
+        ' An error always returns 0.
+        ButtonAction = 0 'Function return value must be set
     End Function
 
 
@@ -655,7 +653,7 @@ ErrHandler:
         Dim filename As String
         Dim iPrintWanted As Integer
         Dim iExecuteWanted As Integer
-        Dim iDeleteFlag As Integer
+        Dim iSaveAll As Integer
         Dim iPostProcess As Integer
         Dim bFilterCheck As Boolean
         Dim bUnReadWanted As Boolean
@@ -671,8 +669,8 @@ ErrHandler:
             iAuto = GetSetting(YSUtil_GetAppTitle, m_section, "AutomaticMode", "0")
             If iAuto Then
                 ' When SaveAll is on, FilterCheck is skipped and every incoming email is saved.
-                iDeleteFlag = GetSetting(YSUtil_GetAppTitle, m_section, "SaveAll", "0")
-                If iDeleteFlag Then
+                iSaveAll = GetSetting(YSUtil_GetAppTitle, m_section, "SaveAll", "0")
+                If iSaveAll Then
                     bFilterCheck = True
                 Else
                     bFilterCheck = saveManager.FilterCheck(item)
@@ -716,20 +714,20 @@ ErrHandler:
                         End If
 
                         If filename <> "" Then
-                            iPostProcess = GetSetting(YSUtil_GetAppTitle, m_section, "PostProcess", 1)
-                            If iPostProcess = 0 Then
+                            iPostProcess = GetSetting(YSUtil_GetAppTitle, m_section, "PostProcess", m_optPostProcessing_unread)
+                            If iPostProcess = m_optPostProcessing_read Then
                                 If objOL.UnRead Then
                                     objOL.UnRead = False
                                     objOL.Save()
                                 End If
-                            ElseIf iPostProcess = 1 Then
+                            ElseIf iPostProcess = m_optPostProcessing_unread Then
                                 If bUnReadWanted Then
                                     If objOL.UnRead = False Then
                                         objOL.UnRead = True
                                         objOL.Save()
                                     End If
                                 End If
-                            ElseIf iPostProcess = 2 Then
+                            ElseIf iPostProcess = m_optPostProcessing_delete Then
                                 'Disable YPFilterCheck function to prevent the double saving of this email
                                 SaveSetting(YSUtil_GetAppTitle, YSUtil_GetAppTitle, "YPTemporarilyDisabled", CStr(True))
                                 objOL.Delete()
@@ -740,7 +738,7 @@ ErrHandler:
                             sMarkEmailCategoryValue = GetSetting(YSUtil_GetAppTitle, m_section, "PrintSuccessCategory", "(none)")
                             WriteToLog("YSItemEvent", "MarkEmailCategoryValue: " & sMarkEmailCategoryValue)
                             ' A deleted email (PostProcess 2) is gone and takes no category.
-                            If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" And iPostProcess <> 2 Then
+                            If sMarkEmailCategoryValue <> "" And sMarkEmailCategoryValue <> "(none)" And iPostProcess <> m_optPostProcessing_delete Then
                                 item.Categories = sMarkEmailCategoryValue
                             End If
                         End If
@@ -822,11 +820,10 @@ ErrHandler:
         Dim filename As String
         Dim objWordApp As Word.Application
         Dim objWord As Word.Document
-        Dim formatAs As Word.WdSaveFormat
-        Dim step_Renamed As Integer
+        Dim lastStep As Integer
 
         CreateTestPDF = False
-        step_Renamed = 4
+        lastStep = 4
 
         ' The test needs PDFTest.docx in the add-in's own folder.
         filename = My.Application.Info.DirectoryPath & "\PDFTest.docx"
@@ -836,7 +833,7 @@ ErrHandler:
             Exit Function
         End If
 
-        step_Renamed = 6
+        lastStep = 6
         objWordApp = New Word.Application
         ' Opened read-only, without conversion prompts and without adding the file to the recent
         ' files list.
@@ -844,7 +841,7 @@ ErrHandler:
 
         If Not (objWord Is Nothing) Then
 
-            step_Renamed = 12
+            lastStep = 12
             'Insert email into outlook for save as pdf
             tempFile = My.Computer.FileSystem.GetTempFileName
             ' GetTempFileName creates an empty .tmp file. Changing the extension to .pdf gives a
@@ -853,9 +850,8 @@ ErrHandler:
 
             WriteToLog("CreateTestPDF", "Saving to " & tempFile)
 
-            step_Renamed = 14
-            formatAs = Word.WdSaveFormat.wdFormatPDF
-            objWord.SaveAs(FileName:=tempFile, FileFormat:=formatAs, AddToRecentFiles:=False)
+            lastStep = 14
+            objWord.SaveAs(FileName:=tempFile, FileFormat:=Word.WdSaveFormat.wdFormatPDF, AddToRecentFiles:=False)
 
             objWord.Close(False)
             objWord = Nothing
@@ -875,7 +871,7 @@ ErrHandler:
         End If
         Exit Function
 ErrHandler:
-        YSUtil_MsgBox("Error occurred at line " & step_Renamed & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.CreateTestPDF")
+        YSUtil_MsgBox("Error occurred at line " & lastStep & ".  Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.CreateTestPDF")
         ' The document is closed and, as above, the Word started here is quit when it holds no
         ' other document, so no hidden Word is left running.
         If Not (objWord Is Nothing) Then objWord.Close(False)
@@ -891,7 +887,6 @@ ErrHandler:
         SaveAs = ""
 
         Dim saveAsDlg As System.Windows.Forms.SaveFileDialog
-        Dim DialogResult As System.Windows.Forms.DialogResult
         Dim MRUPath As String = GetSetting(YSUtil_GetAppTitle, m_section, "SaveAsMRUPath", "")
         Dim savepathdir = IO.Path.GetDirectoryName(savePath)
         Dim savepathfilename = IO.Path.GetFileName(savePath)
@@ -914,8 +909,7 @@ ErrHandler:
             saveAsDlg.InitialDirectory = savepathdir
         End If
 
-        DialogResult = saveAsDlg.ShowDialog()
-        If DialogResult = System.Windows.Forms.DialogResult.OK Then
+        If saveAsDlg.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
             SaveAs = saveAsDlg.FileName
 
             ' The folder of the chosen file is remembered for the next prompt.

@@ -67,7 +67,7 @@ Public Module GlobalShared
     Public Const m_prefDOSSelectedOption = "DOSSelectedOption"
     Public Const m_prefScaleToResolution = "ScaleToResolution"
 
-    Public Const m_oldOldHotkeyKeystroke = "OldHotkeyKeystroke"
+    Public Const m_prefOldHotkeyKeystroke = "OldHotkeyKeystroke"
 
     Public Const m_msgRefreshButton = "RefreshButton"
     Public Const m_msgRefreshHotkey = "RefreshHotkey"
@@ -210,15 +210,15 @@ ErrorHandler:
                 End If
             Else
                 'manual command
-                Dim name As String
+                Dim commandLine As String
                 message = "Manual Command Selected"
                 WriteToLog(moduleName, message)
                 lastLineNumber = 8
-                name = GetSetting(YSUtil_GetAppTitle(), m_section, m_prefExecuteCommandLine, "")
+                commandLine = GetSetting(YSUtil_GetAppTitle(), m_section, m_prefExecuteCommandLine, "")
 
-                If name <> "" Then
+                If commandLine <> "" Then
                     lastLineNumber = 10
-                    execCmd = name.Replace("%1", pathName)
+                    execCmd = commandLine.Replace("%1", pathName)
                 End If
             End If
 
@@ -237,7 +237,7 @@ ErrorHandler:
         Return True
 
 ErrorHandler:
-        YSUtil_MsgBox("Error occurred. lastLineNumber = " & CInt(lastLineNumber) & " Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.ExecuteProgram")
+        YSUtil_MsgBox("Error occurred. lastLineNumber = " & lastLineNumber & " Reason: " & Err.Description, MsgBoxStyle.OkOnly, "IMS.ExecuteProgram")
 
         Exit Function
 
