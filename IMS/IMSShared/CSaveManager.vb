@@ -281,7 +281,7 @@ CatchAll:
     ''' </summary>
     Public Function SaveEmailAsPDF(ByVal olEmail As Outlook.MailItem) As String
         Dim myOutlookName As String
-        Dim myPDFExtension As String
+        Dim myHTMLExtension As String
         Dim myFileName As String
         Dim myTempHTMLFullPath As String
         Dim myPDFFullPath As String = ""
@@ -321,9 +321,9 @@ CatchAll:
         Dim outView As Outlook.Explorer
         Dim outCurrentFolder As Outlook.MAPIFolder
 
-        Dim nPrintPageAs As Integer
-        Dim strAscTranDtl As String
-        Dim strPrintAsPage As String
+        Dim nAttachment As Integer
+        Dim strFileNameOnly As String
+        Dim strAttachmentsXml As String
         Dim strMyTextFileName As String
         Dim rdoECMail As Redemption.RDOEncryptedMessage
         Dim saverequest As System.IO.StreamWriter
@@ -331,7 +331,7 @@ CatchAll:
         Dim strTIFFileName As String
         Dim strSenderEmailAddress As String
         Dim myOutput As String
-        Dim mailDetailInfoNumericDetail As String
+        Dim strIndexXml As String
 
         On Error GoTo CatchAll
 
@@ -372,10 +372,10 @@ CatchAll:
         myTempHTMLFullPath = My.Computer.FileSystem.GetTempFileName
         GlobalShared.MyDeleteFile(myTempHTMLFullPath)
 
-        myPDFExtension = ".mhtml"
+        myHTMLExtension = ".mhtml"
         Dim asFileType As Outlook.OlSaveAsType = Outlook.OlSaveAsType.olMHTML
 
-        myTempHTMLFullPath = myTempHTMLFullPath.Replace(".tmp", myPDFExtension)
+        myTempHTMLFullPath = myTempHTMLFullPath.Replace(".tmp", myHTMLExtension)
         myTempHTMLFullPath = GetUniqueFileName(myTempHTMLFullPath)
 
         errorLine = 5
@@ -461,7 +461,7 @@ CatchAll:
                         Err.Clear()
 
                         On Error GoTo CatchAll
-                        includeMailboxName = CInt(GetSetting(YSUtil_GetAppTitle(), m_section, "IncludeMailboxName", CStr(1)))
+                        includeMailboxName = CInt(GetSetting(YSUtil_GetAppTitle(), m_section, "IncludeMailboxName", "1"))
                         ' With IncludeMailboxName = 0 the mailbox part is cut off. Example: in
                         ' "\\Store\Inbox" the next separator after index 3 is at index 7, which
                         ' leaves "\Inbox".
@@ -731,7 +731,7 @@ CatchAll:
                 If saveAllAsOneWanted Then
                     Dim myMergedPDFDoc As PDFDocument
 
-                    Dim myPDFCount As Integer
+                    Dim nBookmarkPage As Integer
 
                     errorLine = 30
                     myMergedPDFDoc = New PDFDocument("PDFONE-LICENSE-KEY-PLACEHOLDER")
@@ -750,12 +750,12 @@ CatchAll:
                         ' Read before Merge, so it is the page where the merged attachment starts.
                         ' Example: an email PDF of 3 pages puts the first attachment's bookmark on
                         ' page 4.
-                        myPDFCount = myMergedPDFDoc.GetPageCount + 1
+                        nBookmarkPage = myMergedPDFDoc.GetPageCount + 1
 
                         myMergedPDFDoc.Merge(m_listOfAttachments(i))
 
                         myFileName = Path.GetFileName(CStr(m_listOfOriginalAttachments(i)))
-                        myMergedPDFDoc.AddBookmark(myFileName, Nothing, myPDFCount)
+                        myMergedPDFDoc.AddBookmark(myFileName, Nothing, nBookmarkPage)
                     Next
 
                     errorLine = 36
@@ -768,12 +768,12 @@ CatchAll:
                         For i = 1 To m_listOfFailedAttachments.Count
                             errorLine = 380
                             strMyDecryptedPDFName = m_listOfFailedAttachments(i - 1)
-                            strAscTranDtl = Path.GetFileName(strMyDecryptedPDFName)
+                            strFileNameOnly = Path.GetFileName(strMyDecryptedPDFName)
                             myFileName = CStr(m_listOfOriginalFailedAttachments(i - 1))
                             errorLine = 382
                             myFileName = YSUtil_MakeValidFileName(myFileName)
                             errorLine = 384
-                            myFileName = strMyDecryptedPDFName.Replace(strAscTranDtl, myFileName)
+                            myFileName = strMyDecryptedPDFName.Replace(strFileNameOnly, myFileName)
 
                             errorLine = 386
                             My.Computer.FileSystem.CopyFile(strMyDecryptedPDFName, myFileName, True)
@@ -835,11 +835,11 @@ CatchAll:
 
                     strSenderEmailAddress = GlobalShared.FetchSenderSMTPAddress(rdoMyEmail)
 
-                    strAscTranDtl = Path.GetFileName(strTIFFileName)
+                    strFileNameOnly = Path.GetFileName(strTIFFileName)
                     ' The index XML is built as text. To, From, CC, Subject and file names go
                     ' through XMLEncode, while the received time is turned into text with the
                     ' current culture's date format.
-                    mailDetailInfoNumericDetail =
+                    strIndexXml =
                      "<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "Windows-1252" & Chr(
                          34) & "?>" & vbNewLine &
                      "<!--DocumentProfile-->" & vbNewLine &
@@ -852,26 +852,26 @@ CatchAll:
                      "<Date>" & rdoMyEmail.ReceivedTime & "</Date>" & vbNewLine &
                      "</Index>" & vbNewLine &
                      "<FileList>" & vbNewLine &
-                     "<MessageBody>" & GlobalShared.XMLEncode(strAscTranDtl) & "</MessageBody>" & vbNewLine
+                     "<MessageBody>" & GlobalShared.XMLEncode(strFileNameOnly) & "</MessageBody>" & vbNewLine
 
-                    strPrintAsPage = ""
+                    strAttachmentsXml = ""
                     ' Only converted attachments are listed, as Attachment1, Attachment2 and so
                     ' on. Failed ones do not appear.
-                    For nPrintPageAs = 1 To m_listOfOriginalAttachments.Count
-                        strPrintAsPage = _
-                            strPrintAsPage &
-                             "<Attachment" & nPrintPageAs & ">" & GlobalShared.XMLEncode(
-                                 CStr(m_listOfOriginalAttachments(nPrintPageAs - 1))) &
-                             "</Attachment" & nPrintPageAs & ">" & vbNewLine
+                    For nAttachment = 1 To m_listOfOriginalAttachments.Count
+                        strAttachmentsXml = _
+                            strAttachmentsXml &
+                             "<Attachment" & nAttachment & ">" & GlobalShared.XMLEncode(
+                                 CStr(m_listOfOriginalAttachments(nAttachment - 1))) &
+                             "</Attachment" & nAttachment & ">" & vbNewLine
                     Next
-                    mailDetailInfoNumericDetail = mailDetailInfoNumericDetail & strPrintAsPage
-                    mailDetailInfoNumericDetail = mailDetailInfoNumericDetail & "</FileList>"
-                    mailDetailInfoNumericDetail = mailDetailInfoNumericDetail & "</DocumentProfile>"
+                    strIndexXml = strIndexXml & strAttachmentsXml
+                    strIndexXml = strIndexXml & "</FileList>"
+                    strIndexXml = strIndexXml & "</DocumentProfile>"
 
                     strMyTextFileName = strTIFFileName.Replace(".tif", ".xml")
                     ' A StreamWriter opened with only a path overwrites an existing file.
                     saverequest = New System.IO.StreamWriter(strMyTextFileName)
-                    saverequest.Write(mailDetailInfoNumericDetail)
+                    saverequest.Write(strIndexXml)
                     saverequest.Flush()
                     saverequest.Close()
                     saverequest.Dispose()
@@ -946,8 +946,8 @@ CatchAll:
 
                     strSenderEmailAddress = GlobalShared.FetchSenderSMTPAddress(rdoMyEmail)
 
-                    strAscTranDtl = Path.GetFileName(strTIFFileName)
-                    mailDetailInfoNumericDetail =
+                    strFileNameOnly = Path.GetFileName(strTIFFileName)
+                    strIndexXml =
                       "<?xml version=" & Chr(34) & "1.0" & Chr(34) & " encoding=" & Chr(34) & "Windows-1252" & Chr(
                           34) & "?>" & vbNewLine &
                       "<!--DocumentProfile-->" & vbNewLine &
@@ -960,25 +960,25 @@ CatchAll:
                       "<Date>" & rdoMyEmail.ReceivedTime & "</Date>" & vbNewLine &
                       "</Index>" & vbNewLine &
                       "<FileList>" & vbNewLine &
-                      "<MessageBody>" & GlobalShared.XMLEncode(strAscTranDtl) & "</MessageBody>" & vbNewLine
+                      "<MessageBody>" & GlobalShared.XMLEncode(strFileNameOnly) & "</MessageBody>" & vbNewLine
 
-                    strPrintAsPage = ""
-                    For nPrintPageAs = 1 To m_listOfOriginalAttachments.Count
-                        strPrintAsPage = _
-                            strPrintAsPage &
-                             "<Attachment" & nPrintPageAs & ">" & GlobalShared.XMLEncode(
-                                 CStr(m_listOfOriginalAttachments(nPrintPageAs - 1))) &
-                             "</Attachment" & nPrintPageAs & ">" &
+                    strAttachmentsXml = ""
+                    For nAttachment = 1 To m_listOfOriginalAttachments.Count
+                        strAttachmentsXml = _
+                            strAttachmentsXml &
+                             "<Attachment" & nAttachment & ">" & GlobalShared.XMLEncode(
+                                 CStr(m_listOfOriginalAttachments(nAttachment - 1))) &
+                             "</Attachment" & nAttachment & ">" &
                              vbNewLine
                     Next
-                    mailDetailInfoNumericDetail = mailDetailInfoNumericDetail & strPrintAsPage
-                    mailDetailInfoNumericDetail = mailDetailInfoNumericDetail & "</FileList>"
-                    mailDetailInfoNumericDetail = mailDetailInfoNumericDetail & "</DocumentProfile>"
+                    strIndexXml = strIndexXml & strAttachmentsXml
+                    strIndexXml = strIndexXml & "</FileList>"
+                    strIndexXml = strIndexXml & "</DocumentProfile>"
 
 
                     strMyTextFileName = strTIFFileName.Replace(".tif", ".xml")
                     saverequest = New System.IO.StreamWriter(strMyTextFileName)
-                    saverequest.Write(mailDetailInfoNumericDetail)
+                    saverequest.Write(strIndexXml)
                     saverequest.Flush()
                     saverequest.Close()
                     saverequest.Dispose()
@@ -995,7 +995,6 @@ CatchAll:
                 ' OverwriteWanted = 0, GetUniqueFileName adds "-1", "-2" and so on.
                 If saveAttachmentWanted Then
                     Dim nDocInfo As Integer
-                    Dim saveAttachmentTif As String
                     Dim docToSave As String
                     Dim tiffAttachmentFileName As String
 
@@ -1004,10 +1003,9 @@ CatchAll:
 
                     For nDocInfo = 1 To m_listOfAttachments.Count
 
-                        saveAttachmentTif = myPDFFullPath
                         docToSave = Path.GetFileNameWithoutExtension(CStr(m_listOfOriginalAttachments(nDocInfo - 1)))
                         docToSave = YSUtil_MakeValidFileName(docToSave)
-                        tiffAttachmentFileName = saveAttachmentTif.Replace(".pdf", "-" & docToSave & ".tif")
+                        tiffAttachmentFileName = myPDFFullPath.Replace(".pdf", "-" & docToSave & ".tif")
 
                         nOverwriteWanted = CInt(GetSetting(YSUtil_GetAppTitle(), m_section, "OverwriteWanted", "1"))
                         If nOverwriteWanted = 0 Then
@@ -1530,7 +1528,7 @@ CatchAll:
 
 CatchAll:
         strMessage = "Error occurred. Reason: " & Err.Description
-        YSUtil_MsgBox(strMessage, 0, m_section & ".FillDocInfo")
+        YSUtil_MsgBox(strMessage, MsgBoxStyle.OkOnly, m_section & ".FillDocInfo")
 
         FillDocInfo = res
     End Function
@@ -1541,10 +1539,8 @@ CatchAll:
     ''' Resume Next.
     ''' </summary>
     Private Function SafeSaveAsPDF(ByVal myWordDoc As Word.Document, ByVal myPDFEmailFilePath As String) As Boolean
-        Dim PdfStart As String
-        Dim exportFormat As Word.WdExportFormat
+        Dim strMessage As String
         Dim myPageSetup As Word.PageSetup
-        Dim FileFormat As Word.WdSaveFormat
 
         On Error Resume Next
 
@@ -1557,22 +1553,18 @@ CatchAll:
         myPageSetup.PaperSize = _
             CInt(GetSetting(YSUtil_GetAppTitle(), m_section, "PaperSize", CStr(Word.WdPaperSize.wdPaperLetter)))
 
-        FileFormat = Word.WdSaveFormat.wdFormatPDF
-
-        myWordDoc.SaveAs(myPDFEmailFilePath, FileFormat,
+        myWordDoc.SaveAs(myPDFEmailFilePath, Word.WdSaveFormat.wdFormatPDF,
                      AddToRecentFiles:=False)
         If Err.Number Then
-            PdfStart = "Error occurred: Could not save as PDF.  Reason: " & Err.Description &
+            strMessage = "Error occurred: Could not save as PDF.  Reason: " & Err.Description &
                 "; Saving to " & myPDFEmailFilePath & "; " & "Continuing..."
-            YSUtil_MsgBox(PdfStart, MsgBoxStyle.OkOnly, m_section & ".SafeSaveAsPDF")
+            YSUtil_MsgBox(strMessage, MsgBoxStyle.OkOnly, m_section & ".SafeSaveAsPDF")
             Err.Clear()
 
-            exportFormat = Word.WdExportFormat.wdExportFormatPDF
-
-            myWordDoc.ExportAsFixedFormat(myPDFEmailFilePath, exportFormat)
+            myWordDoc.ExportAsFixedFormat(myPDFEmailFilePath, Word.WdExportFormat.wdExportFormatPDF)
             If Err.Number Then
-                PdfStart = "Error occurred.  Could not export as PDF.  Reason: " & Err.Description
-                YSUtil_MsgBox(PdfStart, MsgBoxStyle.OkOnly, m_section & ".SafeSaveAsPDF")
+                strMessage = "Error occurred.  Could not export as PDF.  Reason: " & Err.Description
+                YSUtil_MsgBox(strMessage, MsgBoxStyle.OkOnly, m_section & ".SafeSaveAsPDF")
 
                 myPDFSaved = False
             End If
@@ -1714,7 +1706,7 @@ CatchAll:
 CatchAll:
 
         YSUtil_MsgBox("Error occurred at line " & CStr(errorLine) & ". Reason: " &
-             Err.Description, 0, m_section & ".PreparePDFFileName")
+             Err.Description, MsgBoxStyle.OkOnly, m_section & ".PreparePDFFileName")
 
     End Function
     ''' <summary>
@@ -1723,8 +1715,6 @@ CatchAll:
     ''' &lt;attachment name&gt;. The whole result goes through YSUtil_MakeValidFileName.
     ''' </summary>
     Private Function RenameIt(ByVal olEmail As Outlook.MailItem, Optional ByVal attachmentNameWithoutExtension As String = "") As String
-        Dim myNewFileName As String = ""
-        Dim myOutputText As String
         Dim myOutlookName As String
         Dim myNewDateTime As String
         Dim senderName As String
@@ -1736,8 +1726,7 @@ CatchAll:
         Dim senderEntry As AddressEntry
         Dim outlookMessageFormat As String
         Dim errorLine As Integer
-        Dim strExubiantObjects As CExtendedMAPIProperties
-        Dim valueAsObject As Object
+        Dim myExtendedMAPIProperties As CExtendedMAPIProperties
         Dim replacementAttachmentSave As String
 
         On Error GoTo CatchAll
@@ -1777,7 +1766,7 @@ CatchAll:
         End If
 
         If InStr(1, outlookMessageFormat, "<sender address>", CompareMethod.Text) Then
-            strExubiantObjects = New CExtendedMAPIProperties
+            myExtendedMAPIProperties = New CExtendedMAPIProperties
 
             mySafeMailItem = CreateObject("SSOutlook.SSSafeMailItem")
             mySafeMailItem.Item = olEmail
@@ -1787,27 +1776,23 @@ CatchAll:
                 ' the SMTP address is looked up. Every other sender, and a message with no sender
                 ' entry, takes the address from GetSenderEmailAddress.
                 If senderEntry.Type = "EX" Then
-                    senderAddress = strExubiantObjects.GetSMTPAddress(senderEntry)
+                    senderAddress = myExtendedMAPIProperties.GetSMTPAddress(senderEntry)
                 Else
-                    valueAsObject = mySafeMailItem
-                    senderAddress = strExubiantObjects.GetSenderEmailAddress(valueAsObject)
-                    mySafeMailItem = valueAsObject
+                    senderAddress = myExtendedMAPIProperties.GetSenderEmailAddress(mySafeMailItem)
                 End If
                 senderEntry = Nothing
             Else
-                valueAsObject = mySafeMailItem
-                senderAddress = strExubiantObjects.GetSenderEmailAddress(valueAsObject)
-                mySafeMailItem = valueAsObject
+                senderAddress = myExtendedMAPIProperties.GetSenderEmailAddress(mySafeMailItem)
             End If
 
             mySafeMailItem = Nothing
             outlookMessageFormat = Replace(outlookMessageFormat, "<sender address>", senderAddress, , , CompareMethod.Text)
-            strExubiantObjects = Nothing
+            myExtendedMAPIProperties = Nothing
         End If
 
 
         If InStr(1, outlookMessageFormat, "<to>", CompareMethod.Text) Then
-            strExubiantObjects = New CExtendedMAPIProperties
+            myExtendedMAPIProperties = New CExtendedMAPIProperties
             mySafeMailItem = CreateObject("SSOutlook.SSSafeMailItem")
             mySafeMailItem.Item = olEmail
             toAddress = ""
@@ -1821,7 +1806,7 @@ CatchAll:
             End If
             mySafeMailItem = Nothing
             outlookMessageFormat = Replace(outlookMessageFormat, "<to>", toAddress, , , CompareMethod.Text)
-            strExubiantObjects = Nothing
+            myExtendedMAPIProperties = Nothing
         End If
 
 
@@ -1861,9 +1846,7 @@ CatchAll:
             End If
         End If
 
-        myOutputText = YSUtil_MakeValidFileName(outlookMessageFormat)
-
-        RenameIt = myOutputText
+        RenameIt = YSUtil_MakeValidFileName(outlookMessageFormat)
         Exit Function
 
 CatchAll:
@@ -1871,7 +1854,7 @@ CatchAll:
         ' name.
         YSUtil_MsgBox("Error occurred.  Reason: " & Err.Description, MsgBoxStyle.OkOnly, m_section & ".RenameIt")
 
-        RenameIt = myNewFileName
+        RenameIt = ""
     End Function
 
     ''' <summary>
@@ -1992,11 +1975,11 @@ CatchAll:
                             ' output is deleted either way.
                             strDocument = ConvertToTiff(tempFileName)
                             If strDocument <> "" Then
-                                Dim saveDocumentWithAttachments As Boolean
+                                Dim saveAttachment As Boolean
 
-                                saveDocumentWithAttachments = SaveIMGAsPDF(strDocument)
+                                saveAttachment = SaveIMGAsPDF(strDocument)
 
-                                If saveDocumentWithAttachments = False Then
+                                If saveAttachment = False Then
                                     m_listOfFailedAttachments.Add(tempFileName)
                                     m_listOfOriginalFailedAttachments.Add(rdoAttachment.FileName)
                                     GlobalShared.MyDeleteFile(strDocument)
@@ -2250,8 +2233,6 @@ CatchAll:
         Dim myWordDoc As Word.Document
         Dim myWordDocs As Word.Documents
         Dim myPageSetup As Word.PageSetup
-        Dim FileFormat As Word.WdSaveFormat
-        Dim exportFormat As Word.WdExportFormat
 
         On Error GoTo CatchAll
 
@@ -2290,16 +2271,13 @@ CatchAll:
             myPDFFullPath = My.Computer.FileSystem.GetTempFileName
             myPDFFullPath = myPDFFullPath.Replace(".tmp", ".pdf")
 
-            FileFormat = Word.WdSaveFormat.wdFormatPDF
             result = True
             On Error Resume Next
             Err.Clear()
 
-            FileFormat = Word.WdSaveFormat.wdFormatPDF
-
             ' SaveAs PDF is tried first and ExportAsFixedFormat is the fallback. False results
             ' only when both raise errors.
-            myWordDoc.SaveAs(myPDFFullPath, FileFormat,
+            myWordDoc.SaveAs(myPDFFullPath, Word.WdSaveFormat.wdFormatPDF,
                      AddToRecentFiles:=False)
 
             If Err.Number Then
@@ -2307,9 +2285,7 @@ CatchAll:
                     "; Continuing...", MsgBoxStyle.OkOnly, m_section & ".SafeSaveDOCAsPDF")
                 Err.Clear()
 
-                exportFormat = Word.WdExportFormat.wdExportFormatPDF
-
-                myWordDoc.ExportAsFixedFormat(myPDFFullPath, exportFormat)
+                myWordDoc.ExportAsFixedFormat(myPDFFullPath, Word.WdExportFormat.wdExportFormatPDF)
                 If Err.Number Then
                     YSUtil_MsgBox("Error occurred.  Could not export as PDF.  Reason: " & Err.Description, MsgBoxStyle.OkOnly,
                         m_section & ".SafeSaveDOCAsPDF")
@@ -2329,7 +2305,7 @@ CatchAll:
                 GlobalShared.WriteToLog("SaveDOCAsPDF", "Successfully saved " & myPDFFullPath)
             End If
         Else
-            YSUtil_MsgBox("Error occurred.  Failed to open " & wordDocFileName, 0, "")
+            YSUtil_MsgBox("Error occurred.  Failed to open " & wordDocFileName, MsgBoxStyle.OkOnly, "")
             ' keep going
         End If
 
@@ -2501,7 +2477,7 @@ CatchAll:
     ''' </summary>
     Private Function ExcelGetLastColumn(ByVal myExcelWorkSheet As Excel.Worksheet) As String
         Dim i As Integer
-        Dim v As Boolean
+        Dim checkAgain As Boolean
         Dim strCellContents As String
         Dim myRange As Excel.Range
 
@@ -2510,24 +2486,24 @@ CatchAll:
 
         i = myExcelWorkSheet.UsedRange.Columns.Count
 
-        v = True
-        Do While v
+        checkAgain = True
+        Do While checkAgain
             myRange = myExcelWorkSheet.Cells(1, i)
             strCellContents = myRange.Text
 
             If Err.Number = 0 Then
                 If strCellContents Is Nothing Then
                     i = i - 1
-                    v = False
+                    checkAgain = False
                     Exit Do
                 ElseIf strCellContents = "" Then
                     i = i - 1
-                    v = False
+                    checkAgain = False
                     Exit Do
                 End If
             Else
                 i = i - 1
-                v = False
+                checkAgain = False
                 Exit Do
             End If
 
@@ -2551,7 +2527,7 @@ CatchAll:
     ''' Starts from the used-range row count and steps back one row when the cell in the given
     ''' column reads as Nothing. A read error keeps the count.
     ''' </summary>
-    Private Function ExcelGetLastRow(ByVal myExcelWorkSheet As Excel.Worksheet, ByVal columnEmailAddressIndex As Integer) As Integer
+    Private Function ExcelGetLastRow(ByVal myExcelWorkSheet As Excel.Worksheet, ByVal columnIndex As Integer) As Integer
         Dim result As Integer
         Dim myRange As Excel.Range
         Dim strCellContents As String
@@ -2560,7 +2536,7 @@ CatchAll:
         On Error Resume Next
 
         result = myExcelWorkSheet.UsedRange.Rows.Count
-        myRange = myExcelWorkSheet.Cells(result, columnEmailAddressIndex)
+        myRange = myExcelWorkSheet.Cells(result, columnIndex)
         strCellContents = myRange.Text
 
         If Err.Number = 0 Then
@@ -2847,7 +2823,7 @@ CatchAll:
                     wordTable.Select()
                     wordTable.PreferredWidthType = Word.WdPreferredWidthType.wdPreferredWidthPercent
                     ' PreferredWidthPercent (default 100) sets the table width.
-                    wordTable.PreferredWidth = CInt(GetSetting(YSUtil_GetAppTitle(), m_section, "PreferredWidthPercent", CStr(100)))
+                    wordTable.PreferredWidth = CInt(GetSetting(YSUtil_GetAppTitle(), m_section, "PreferredWidthPercent", "100"))
 
                     GlobalShared.WriteToLog("SaveMsgAsPDF", "Table found, adjusting the width to " & CStr(wordTable.PreferredWidth) & "%")
                     wordTable = Nothing
@@ -2904,13 +2880,11 @@ CatchAll:
         Dim listOfOriginalFilenames As New ArrayList()
         Dim listOfAttachments As New ArrayList()
         Dim nameIndex As Integer
-        Dim zipFullPathName As String
-        zipFullPathName = zipFileName
 
-        If (C1.C1Zip.C1ZipFile.IsZipFile(zipFullPathName)) Then
-            GlobalShared.WriteToLog("SaveZIPAsPDF", "Zip file candidate: " & zipFullPathName)
+        If (C1.C1Zip.C1ZipFile.IsZipFile(zipFileName)) Then
+            GlobalShared.WriteToLog("SaveZIPAsPDF", "Zip file candidate: " & zipFileName)
 
-            myZipFile = New C1.C1Zip.C1ZipFile(zipFullPathName)
+            myZipFile = New C1.C1Zip.C1ZipFile(zipFileName)
             myEntries = myZipFile.Entries
             For i = 0 To myEntries.Count - 1
                 strPDFFullPath = My.Computer.FileSystem.GetTempFileName
@@ -3050,13 +3024,13 @@ CatchAll:
         SaveSetting(YSUtil_GetAppTitle(), m_section, "SavedTIFFilename", "")
 
         errorLine = 4
-        Dim x As New ElnetoShared.CProcessList()
+        Dim processList As New ElnetoShared.CProcessList()
         ' A helper still running means an earlier job has not finished yet.
-        If x.IsProcessRunning("PrintHelperEx") Then
+        If processList.IsProcessRunning("PrintHelperEx") Then
             YSUtil_MsgBox("Error occurred.  Trying to convert a new file before the previous one has fully exited. " &
-                          "Increase the delay between print jobs. Continuing anyway...", 0, m_section & ".PrintItem")
+                          "Increase the delay between print jobs. Continuing anyway...", MsgBoxStyle.OkOnly, m_section & ".PrintItem")
         End If
-        x = Nothing
+        processList = Nothing
 
         errorLine = 6
 
@@ -3153,7 +3127,7 @@ CatchAll:
         On Error GoTo CatchAll
 
         strFileName = fullPathName
-        myAppendix = CStr(0)
+        myAppendix = "0"
         myPath = System.IO.Path.GetDirectoryName(strFileName)
         myFirstPart = System.IO.Path.GetFileNameWithoutExtension(strFileName)
         myExtension = System.IO.Path.GetExtension(strFileName)
