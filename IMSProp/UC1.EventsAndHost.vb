@@ -42,9 +42,7 @@ Partial Public Class UC1
     ''' re-ticks only the boxes whose text is non-empty, so the filters come back as they were.
     ''' </summary>
     Private Sub optFilteringRuleSaveAll_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optFilteringRuleSaveAll.CheckedChanged
-        Dim bOptFilteringRuleSaveAllChecked As Boolean
-        bOptFilteringRuleSaveAllChecked = eventSender.Checked
-        If bOptFilteringRuleSaveAllChecked Then
+        If eventSender.Checked Then
             chkSaveBySubject.CheckState = System.Windows.Forms.CheckState.Unchecked
             chkSaveByBody.CheckState = System.Windows.Forms.CheckState.Unchecked
             chkSaveByFrom.CheckState = System.Windows.Forms.CheckState.Unchecked
@@ -64,7 +62,7 @@ Partial Public Class UC1
         SetDirty()
     End Sub
 
-    Private Sub optPostProcessMarkASRead_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optPostProcessMarkAsRead.CheckedChanged
+    Private Sub optPostProcessMarkAsRead_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optPostProcessMarkAsRead.CheckedChanged
         SetDirty()
     End Sub
     Private Sub optPostProcessMarkAsUnread_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles optPostProcessMarkAsUnread.CheckedChanged
@@ -297,10 +295,9 @@ ErrorHandler:
         Dim sTarget As String
         Dim sSaveFolderMRU As String
 
-        sSaveFolderMRU = CYSUtil.YSUtil_GetAppTitle
         ' The last chosen save folder is used as the dialog's start point. The app data folder is
         ' the default when none has been stored yet.
-        sSaveFolderMRU = GetSetting(sSaveFolderMRU, "IMS", "SaveMRUFolder", YSUtil_GetAppDataFolder(False))
+        sSaveFolderMRU = GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "SaveMRUFolder", YSUtil_GetAppDataFolder(False))
 
         WriteToLog("cmdSaveFolder", "SaveMRUFolder: " & sSaveFolderMRU)
 
@@ -350,7 +347,7 @@ ErrorHandler:
 
         SetDirty()
         ' Any state other than Unchecked, including Indeterminate, enables the program options.
-        If chkExecute.CheckState <> 0 Then
+        If chkExecute.CheckState <> CheckState.Unchecked Then
             grpExecuteProgramOptions.Enabled = True
             txtExecuteCommandLine.Enabled = True
             cmdExecuteBrowseForProgram.Enabled = True

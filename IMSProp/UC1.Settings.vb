@@ -1,4 +1,5 @@
 Imports IMS.IMSShared.GlobalShared
+Imports Word = Microsoft.Office.Interop.Word
 Imports ElnetoShared
 Imports ElnetoShared.CYSUtil
 
@@ -135,7 +136,7 @@ Partial Public Class UC1
         chkRemoveEmailHeader.Checked = CBool(GetPref(m_prefRemoveEmailHeaderWanted, "False"))
         chkAccountNameWanted.Checked = CBool(GetPref(m_prefAccountNameWanted, "False"))
         chkPageNumbersWanted.Checked = CBool(GetPref(m_prefPageNumbersWanted, "True"))
-        optPaperSizeA4.Checked = (CInt(GetPref(m_prefPaperSize, "2")) = 7)
+        optPaperSizeA4.Checked = (CInt(GetPref(m_prefPaperSize, CStr(Word.WdPaperSize.wdPaperLetter))) = Word.WdPaperSize.wdPaperA4)
         optPaperSizeLetter.Checked = Not optPaperSizeA4.Checked
 
         cboDOSCommands.Text = GetPref(m_prefDOSCommand, "Copy")
@@ -197,7 +198,7 @@ Partial Public Class UC1
         SavePref(m_prefRemoveEmailHeaderWanted, chkRemoveEmailHeader.Checked)
         SavePref(m_prefAccountNameWanted, chkAccountNameWanted.Checked)
         SavePref(m_prefPageNumbersWanted, chkPageNumbersWanted.Checked)
-        SavePref(m_prefPaperSize, IIf(optPaperSizeA4.Checked, 7, 2))
+        SavePref(m_prefPaperSize, IIf(optPaperSizeA4.Checked, Word.WdPaperSize.wdPaperA4, Word.WdPaperSize.wdPaperLetter))
 
         SavePref(m_prefDOSCommand, cboDOSCommands.Text)
         SavePref(m_prefDOSDestinationPath, txtDOSDestinationPath.Text)

@@ -47,7 +47,7 @@ Partial Class frmProcessNow
         'get the list of folders - this was added because we cannot guarantee that because we are going through an
         'outlook add-in that the store id and entry id stay the same from one interop interval to the next
         'if ENTRYID changes all one-offs go away.
-        helpString = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(184))
+        helpString = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 184)
         With exp
             ' False asks for a single folder, True in the multi-folder handler asks for several.
             ' The list is reloaded only when the picker returns True.
@@ -79,7 +79,7 @@ ErrorHandler:
         'get the list of folders - this was added because we cannot guarantee that because we are going through an
         'outlook add-in that the store id and entry id stay the same from one interop interval to the next
         'if ENTRYID changes all one-offs go away.
-        helpString = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(184))
+        helpString = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 184)
         With exp
             If .PickOutlookFolders(olApp, True, m_synchronizeFolderList, helpString) Then
                 Call LoadIt()
@@ -104,7 +104,7 @@ ErrorHandler:
         Dim cnt As Integer
 
         'fill from registry
-        cnt = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "ProcessNowFolderCount", CStr(0)))
+        cnt = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "ProcessNowFolderCount", "0"))
         For i = 1 To cnt
             af = New CFolder
             af.Name = GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "ProcessNowFolderName" & CStr(i), "")
@@ -204,7 +204,7 @@ ErrorHandler:
         saveAllEmails = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "SaveAll", "1"))
 
         lastLine = 8
-        postProcessChoice = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "PostProcess", CStr(1)))
+        postProcessChoice = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "PostProcess", CStr(GlobalShared.m_optPostProcessing_unread)))
 
         lastLine = 10
         iMimicOutlookFolders = CInt(GetSetting(CYSUtil.YSUtil_GetAppTitle, "IMS", "ImitateOutlookFolders", "0"))
@@ -228,7 +228,7 @@ ErrorHandler:
         totalFolderCount = m_synchronizeFolderList.Count
         lastLine = 24
         If (totalFolderCount = 0) Then
-            Call MsgBox(CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(185)), MsgBoxStyle.OkOnly, _
+            Call MsgBox(CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 185), MsgBoxStyle.OkOnly, _
                 "Imaging Made Simple")
             Call GlobalShared.WriteToLog("ProcessNow", "No Outlook folders chosen")
             cmdProcessNow.Enabled = True
@@ -266,8 +266,8 @@ ErrorHandler:
             If folder IsNot Nothing Then
                 ' Only mail and post folders are processed, and inside them only items whose type
                 ' name is MailItem; anything else is skipped without being counted as a failure.
-                If CBool(folder.DefaultItemType = Outlook.OlItemType.olMailItem) _
-                    Or CBool(folder.DefaultItemType = Outlook.OlItemType.olPostItem) _
+                If (folder.DefaultItemType = Outlook.OlItemType.olMailItem) _
+                    Or (folder.DefaultItemType = Outlook.OlItemType.olPostItem) _
                         Then
                     ' With mimicking on, each folder gets its own subfolder under the root, e.g.
                     ' root "C:\Out\" and path "Mailbox\Inbox" give "C:\Out\Mailbox\Inbox\". The
@@ -304,8 +304,8 @@ ErrorHandler:
                     End If
                     itemIterator = 1
 
-                    lblFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(186)) & _
-                        CStr(folderIterator) & CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(187)) & _
+                    lblFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 186) & _
+                        CStr(folderIterator) & CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 187) & _
                         CStr(totalFolderCount) & ": " & folder.Name
                     ' DoEvents lets the label repaint and lets a Cancel click run, which is what
                     ' clears m_keepGoing during the loop.
@@ -450,11 +450,11 @@ ErrorHandler:
             End If
         Next folderIterator
 
-        lblFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(188))
+        lblFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 188)
         System.Windows.Forms.Application.DoEvents()
 
-        Call MsgBox(CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(189)), MsgBoxStyle.OkOnly, _
-            "Imaging Made Simple" & CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(190)))
+        Call MsgBox(CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 189), MsgBoxStyle.OkOnly, _
+            "Imaging Made Simple" & CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 190))
         ' m_engine is kept for the next run in this form; it is released when the form closes.
         cmdProcessNow.Enabled = True
         cmdCancel.Enabled = False
@@ -577,19 +577,19 @@ ErrorHandler:
 
     Private Sub SetControlsWithLocalStrings()
         'just do static text
-        Me.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(100))
+        Me.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 100)
 
         With Me
-            .Label1.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(101))
-            .Frame2.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(102))
-            .lblDetails.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(103))
-            .cmdProcessNow.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(104))
-            .Label3.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(105))
-            .Frame1.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(106))
-            .lblFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(107))
-            .cmdOK.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(108))
-            .cmdSingleFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(270))
-            .cmdMultiFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, CStr(282))
+            .Label1.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 101)
+            .Frame2.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 102)
+            .lblDetails.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 103)
+            .cmdProcessNow.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 104)
+            .Label3.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 105)
+            .Frame1.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 106)
+            .lblFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 107)
+            .cmdOK.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 108)
+            .cmdSingleFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 270)
+            .cmdMultiFolder.Text = CYSUtil.YSUtil_GetHelpForControl(m_langStrings, 282)
         End With
     End Sub
 
